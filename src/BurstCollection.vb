@@ -1689,9 +1689,9 @@ Process:        ' no more "$" elements to deal with.. even empty lines and blank
         ' store the two digit value starting at index i
         Dim t As Integer
         t = v Mod 10
-        Mid$(s, i + 1, 1) = Chr$(t + Asc("0"))
+        Mid$(s, i + 1, 1) = Chr(t + Asc("0"))
         t = v \ 10
-        Mid$(s, i, 1) = Chr$(t + Asc("0"))
+        Mid$(s, i, 1) = Chr(t + Asc("0"))
 
     End Sub
 

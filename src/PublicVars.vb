@@ -647,6 +647,7 @@ Public Module PublicVars
     TDS_TEST_CAPTIONS = 3
     TT = 4
     TEXTBLANKSEPARATED = 5
+    VCDMPEGX = 6
   End Enum
 
 
@@ -659,6 +660,11 @@ Public Module PublicVars
     ROLLUP = 2
     PAINTON = 3
     BLOCKROLL = 4
+    MONOLOGUE = ROLLUP
+  End Enum
+
+  Public Enum cctTimeSource
+    TIMING_SOURCE_RWC = 3
   End Enum
 
   Public Enum OUTPUT_DEVICE_TYPE

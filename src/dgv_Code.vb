@@ -76,7 +76,7 @@ Public Module dgv_code
     '   Return the index into the rows data structure of the appended row.
     Public Function dgvAppendRow()
         Dim u As Integer
-        If dgv.Columns.GetColumnCount(DataGridViewElementStates.None) = 0 Then
+        If dgv.Columns.Count = 0 Then
             '   There are no columns. Not sure if this can ever be called.
             u = -1
         Else

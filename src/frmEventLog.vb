@@ -7,10 +7,11 @@ Public Class frmEventLog
     Private bFirstShowing As Boolean = True
 
     ''' <summary>
-    ''' Closing only hides the window, so the log text is kept for the next showing; the main menu
+    ''' Closing, except at the program's exit, only hides the window, so the log text is kept for the next showing; the main menu
     ''' check is cleared to match.
     ''' </summary>
     Private Sub frmEventLog_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        If isGracefullyClosing Then Exit Sub
         Me.Hide()
         g_frmMain.ShowLogToolStripMenuItem.Checked = False
         frmTimecode.setLogMenuState()

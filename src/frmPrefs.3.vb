@@ -9,7 +9,7 @@ Imports System.Collections.ObjectModel
 Partial Public Class frmPrefs
     Inherits System.Windows.Forms.Form
 
-    Private Sub frmPrefs_Load(sender As Object, e As EventArgs)
+    Private Sub frmPrefs_Load(sender As Object, e As EventArgs) Handles Me.Load
 
         Dim tval As String
         Dim known_color As KnownColor
@@ -719,7 +719,7 @@ Partial Public Class frmPrefs
 
     End Sub
 
-    Private Sub frmPrefs_Activated(sender As Object, e As EventArgs)
+    Private Sub frmPrefs_Activated(sender As Object, e As EventArgs) Handles Me.Activated
 
         ' this weird thing is because the Load fires twice. I don't know why, and this is a clumsy fix
         ' for our UI not flashing in the center of the screen first and then jumping to be centered

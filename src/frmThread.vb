@@ -428,6 +428,9 @@ Public Class frmThread
     ''' SomeBurst. Indexes past the end are clamped to the last burst. Nothing happens unless
     ''' bConnectedOut is set. CDbl throws on non-numeric text, and it sits outside any Try.
     ''' </summary>
+    Public Sub sendRandomTextPublic(ByVal s As String)
+        sendBurstPublic(s)
+    End Sub
     Public Sub sendIthBurstPublic(ByVal s_ith As String)
         '
         Dim iBurstNum As Integer

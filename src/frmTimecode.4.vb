@@ -249,6 +249,7 @@ Partial Public Class frmTimecode
 
     Public Sub gracefulExit()
         Dim bShutMeDown As Boolean = isGracefullyClosing
+        isGracefullyClosing = True
 
         Console.WriteLine("gracefulExit called")
 

@@ -339,7 +339,7 @@ Partial Public Class frmTimecode
             Else
                 'This is a legendary caption with no text.
                 'Change it for rendering in tabluation.
-                If aBurst.captionStyle = PublicVars.eCaptionStyle.CAPTION_STYLE_POP_UP Then
+                If aBurst.captionStyle = CCSTYLETYPE.POPON Then
                     ' Sox and DW both produce very wacky output if they see the invalid Ex,D EOC command bytes in markup text
                     ' when decoding an EOC text burst originating as a pop-on caption (all red boxes and such)
                     strCaption = strCaption.Replace("<blank>", "XXXXXXX ERASE XXXXXXX") 'changed from (Ex, D) command codes

@@ -485,6 +485,10 @@ Partial Public Class frmTimecode
 
     End Sub
 
+    Public Sub displayOffset(ByVal sPrev As String)
+        doStatus("Offset " + sPrev + " -> " + g_sOffset)
+    End Sub
+
     Private Sub btnToggleStartStop_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
         ' Every key is swallowed, so the keyboard can never press this button.
         e.SuppressKeyPress = True
@@ -710,7 +714,7 @@ Partial Public Class frmTimecode
     Public Shared Function GetLnkTarget(lnkPath As String) As String
         Try
             lnkPath = System.IO.Path.GetFullPath(lnkPath)
-            Dim appShell = CType(Activator.CreateInstance(Type.GetTypeFromProgID("Shell.Application")), Object)
+            Dim appShell = CreateObject("Shell.Application")
             ' The shortcut is resolved through the Shell.Application COM object. On any failure
             ' the event log is saved to the temp folder and "" is returned.
             Return CType(appShell.NameSpace(System.IO.Path.GetDirectoryName(lnkPath)).Items().Item(System.IO.Path.GetFileName(lnkPath)).GetLink(), Shell32.ShellLinkObject).Target.Path

@@ -403,7 +403,7 @@ Partial Public Class frmTimecode
         Dim ii As String
         ii = i.ToString
         myBursts.m_iCurBurst = i + 1
-        If myBursts.getIthBurst(myBursts.m_iCurBurst).captionStyle = caption_style_enum.caption_style_monologue Then
+        If myBursts.getIthBurst(myBursts.m_iCurBurst).captionStyle = CCSTYLETYPE.MONOLOGUE Then
             bInMonologue = True
             iMonologueLine = 1
         Else
@@ -496,7 +496,7 @@ Partial Public Class frmTimecode
         msg = dgv.CurrentCell.Value?.ToString()
 
         bInMonologue = True
-        If mb.captionStyle = caption_style_enum.caption_style_monologue Then
+        If mb.captionStyle = CCSTYLETYPE.MONOLOGUE Then
             bInMonologue = True
         Else
             bInMonologue = False
@@ -640,7 +640,7 @@ update_dgv:
             ' On stop, the selection moves to the row after the preshow, burst preshowIndexEnd +
             ' 1, but only if such a row exists. Monologue state is set to match that burst.
             If preshowIndexEnd < someDgv.Rows.Count Then
-                If myBursts.getIthBurst(preshowIndexEnd + 1).captionStyle = caption_style_enum.caption_style_monologue Then
+                If myBursts.getIthBurst(preshowIndexEnd + 1).captionStyle = CCSTYLETYPE.MONOLOGUE Then
                     bInMonologue = True
                 Else
                     bInMonologue = False

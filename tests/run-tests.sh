@@ -1,0 +1,11 @@
+#!/bin/bash
+# Builds the program and its tests, then runs the tests under Mono on a virtual display, inside a
+# new PID namespace (the program kills every process named node that it can see).
+set -e
+cd "$(dirname "$0")"
+dotnet build ccTheater.Tests.vbproj -nologo -v q
+export ComSpec=/bin/sh MONO_IOMAP=all
+exec unshare -fp --mount-proc bash -c '
+  D=$((100 + RANDOM % 800)); Xvfb :$D -screen 0 1400x1000x24 -nolisten tcp >/dev/null 2>&1 & sleep 1
+  DISPLAY=:$D mono "$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
+    bin/Debug/net48/ccTheater.Tests.dll -parallel none -noappdomain "$@"' run-tests "$@"
