@@ -5,6 +5,8 @@ set -e
 cd "$(dirname "$0")"
 dotnet build ccTheater.Tests.vbproj -nologo -v q
 export ComSpec=/bin/sh MONO_IOMAP=all
+# Fresh settings (My.Settings' user.config) and temp folder for every run.
+export XDG_DATA_HOME=$(mktemp -d) XDG_CONFIG_HOME=$(mktemp -d) TMPDIR=$(mktemp -d)
 exec unshare -fp --mount-proc bash -c '
   D=$((100 + RANDOM % 800)); Xvfb :$D -screen 0 1400x1000x24 -nolisten tcp >/dev/null 2>&1 & sleep 1
   DISPLAY=:$D mono "$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
