@@ -38,7 +38,7 @@ Public Class BurstCollection
     Private m_sMessages As String       'file header info
     Private m_FirstTime As String
     Private m_LastTime As String
-    Private m_sTitle As String
+    Private m_sTitle As String = ""
 
     Public m_iCurBurst As Integer
     Private m_iJustFound As Integer
@@ -498,6 +498,7 @@ Public Class BurstCollection
         ' returns Nothing and .Value throws; nothing in this method catches it.
         Dim sLangXmlInDoc As String = xmlNodeList.Item(0).Attributes.GetNamedItem("xml:lang").Value
         sLangInDoc = langXmlToNative(sLangXmlInDoc)
+        m_sLangXml = sLangXmlInDoc
 
         ' is it a close caption (probably a Description) or dvs - an Audio Text file? work that decision out now
         If Mid(sLangXmlInDoc, 1, 3) = "dvs" Then
@@ -922,7 +923,7 @@ Public Class BurstCollection
                         End If
                         Select Case (cmd)
                             Case "mono", "monologue", "rollup", "rollon", "roll"
-                                bPopOnStyle = True
+                                bPopOnStyle = False
                                 captionStyleCur = CCSTYLETYPE.ROLLUP
                             Case "popon", "popup", "pop"
                                 bPopOnStyle = False

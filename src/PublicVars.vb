@@ -347,10 +347,10 @@ Public Module PublicVars
   Public g_bgcolor As Color = g_defbgcolor
   Public g_fgcolor As Color = g_deffgcolor
   ''' <summary>
-  ''' An upper bound of 16 gives 17 slots, indexes 0 to 16. That is the count written to and read
-  ''' from the customColors setting.
+  ''' An upper bound of 15 gives the colour dialog's 16 slots, indexes 0 to 15. That is the count
+  ''' written to and read from the customColors setting.
   ''' </summary>
-  Public g_iCustomColors(16) As Integer ' basicaly a fixed length array that is initialized nop
+  Public g_iCustomColors(15) As Integer ' basicaly a fixed length array that is initialized nop
 
 #End Region
 
@@ -986,7 +986,7 @@ Public Module PublicVars
     ' save the custom colors
     Dim customColors As String = ""
     ' Example: {0, 255, 16777215, ...} is stored as "0;255;16777215;...", with one number for each
-    ' of the 17 slots.
+    ' of the 16 slots.
     customColors = String.Join(";", (From n In g_iCustomColors Select str = n.ToString).ToArray)
     My.Settings.customColors = customColors
 
@@ -1151,7 +1151,7 @@ Public Module PublicVars
     Try
       Dim arr As String() = custCol.Split(";"c)
       ' If any entry fails to convert, the exception is swallowed and g_iCustomColors keeps its
-      ' earlier contents. An empty setting splits to one empty string, which fails, so the 17-slot
+      ' earlier contents. An empty setting splits to one empty string, which fails, so the 16-slot
       ' default stays. A successful parse replaces the array with one of whatever length was
       ' stored.
       g_iCustomColors = (From s In arr Select Convert.ToInt32(s)).ToArray
@@ -1226,6 +1226,7 @@ Public Module PublicVars
     bRunNodeInternally = My.Settings.bRunNode
     nodeTcpHost = My.Settings.StreamTcp
     If nodeTcpHost.Trim = "" Then nodeTcpHost = My.Settings.PropertyValues("StreamTcp").Property.DefaultValue
+    nodeTcpPort = My.Settings.StreamPort
     bUseSsl = My.Settings.bUseSsl
     sslPort = My.Settings.sslPort
     nodeTextServerHost = My.Settings.TextServerTcp

@@ -89,6 +89,12 @@ Partial Public Class frmPrefs
         ' on event order. Recomputing here makes the saved value follow the checked button: NOP 0,
         ' STB 1, CLS 2, and 0 when none is checked.
         i_ExitDisplayTask = IIf(rbExitDispNOP.Checked, 0, IIf(rbExitDispSTB.Checked, 1, IIf(rbExitDispCLS.Checked, 2, 0)))
+        bRwcAvailable = chkRWC.Checked
+        sRwcPortNumber = (cmbPort.SelectedIndex + 1).ToString
+        sRwcBaudRate = cmbBaud.SelectedItem.ToString
+        sRwcParity = cmbParity.SelectedItem.ToString
+        sRwcDataBits = (cmbDataBits.SelectedIndex + 5).ToString
+        sRwcStopBits = cmbStopBits.SelectedItem.ToString
         bObfuscate = IIf(chkObfuscate.Checked, True, False) 'need to set this globally so format() routine still works after cancel edit
         iObfuscateType = lbObfuscateType.SelectedIndex
 
@@ -258,11 +264,11 @@ Partial Public Class frmPrefs
 
     ' test the DataWall Display
     Public Sub testDisplay()
-        Format((cmbPort.SelectedIndex + 1).ToString, "")
-        Format((cmbBaud.SelectedItem.ToString), "")
-        Format(cmbParity.SelectedItem.ToString, "")
-        Format((cmbDataBits.SelectedIndex + 5).ToString, "")
-        Format(cmbStopBits.SelectedItem.ToString, "")
+        sRwcPortNumber = (cmbPort.SelectedIndex + 1).ToString
+        sRwcBaudRate = cmbBaud.SelectedItem.ToString
+        sRwcParity = cmbParity.SelectedItem.ToString
+        sRwcDataBits = (cmbDataBits.SelectedIndex + 5).ToString
+        sRwcStopBits = cmbStopBits.SelectedItem.ToString
         Format(sRwcBaudRate & "," & Mid(sRwcParity, 1, 1) & "," & sRwcDataBits & "," & sRwcStopBits, "")
 
         Dim colPorts As String() = System.IO.Ports.SerialPort.GetPortNames
@@ -275,6 +281,8 @@ Partial Public Class frmPrefs
 
         ' From here any runtime error jumps to Failure and shows a single message.
         On Error GoTo Failure
+        frmTimecode.setRWCserialParams()
+        frmTimecode.SerialRWC.Open()
 
         If Not frmTimecode.SerialRWC.IsOpen Then
             MsgBox("Can't open port")

@@ -132,6 +132,7 @@ Partial Public Class frmPrefs
 
 
         localfgcolor = g_fgcolor
+        localcustomcolors = g_iCustomColors
 
         tbFgColorView.BackColor = localfgcolor
 

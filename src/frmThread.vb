@@ -344,7 +344,6 @@ Public Class frmThread
         sEncoded = sEncoded.Replace("<br/>", "<br />")
         sEncoded = sEncoded.Replace(vbCrLf, "<br />")
         sEncoded = WebUtility.UrlEncode(sEncoded)   ' added 20130220
-        sEncoded = s
         ' The UTF-8 bytes must fit outBuff (4097 bytes). GetBytes is outside the Try, and write
         ' exceptions are caught by the empty Catch.
         iOutLen = encUtf8.GetBytes(sEncoded, 0, sEncoded.Length, outBuff, 0)
@@ -1353,6 +1352,9 @@ Public Class frmThread
     Private Sub frmThread_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' Closing is refused while the guide track is locked to this stream's id and type. Any
         ' other close shuts the stream down.
+        ' Under Mono a window closed inside its Load (a refused licence) stays in
+        ' Application.OpenForms, so Application.Exit raises this again on the closed window.
+        If IsDisposed Then Exit Sub
         If PublicVars.guideStreamLocked And (sMeetingID = PublicVars.sGuideLangXml) And (local_channelType = PublicVars.sChannelType) Then
             e.Cancel = True
             MsgBox("Cannot close stream associated with Guide Track")
@@ -1509,8 +1511,8 @@ Public Class frmThread
         ' decodes as replacement characters.
         Dim bufferOut As Byte() = New Byte(1024) {}
         iBytesRead = tcpOut.Read(bufferOut)
-        sLog = RTrim(encUtf8.GetString(bufferOut, 0, iBytesRead))
         If iBytesRead > 0 Then
+            sLog = RTrim(encUtf8.GetString(bufferOut, 0, iBytesRead))
 
             doLog(sLog)
         Else

@@ -63,7 +63,7 @@ Partial Public Class frmTimecode
             'cd to nodePath folder
             PublicVars.cmdShellTCP.Write("cd " + nodePath)
 
-            cmd = "node tcp -p " + PublicVars.nodeTcpPort.ToString + " --textServer=http://" + PublicVars.nodeTextServerHost + ":" + IIf(PublicVars.bUseSsl, " sslPort=[" + PublicVars.sslPort.ToString + "]", PublicVars.nodeTextServerPort.ToString)
+            cmd = "node tcp -p " + PublicVars.nodeTcpPort.ToString + " --textServer=http://" + PublicVars.nodeTextServerHost + ":" + PublicVars.nodeTextServerPort.ToString
             PublicVars.cmdShellTCP.Write(cmd)
             log("Entrance ramp at localhost, port=[" + PublicVars.nodeTcpPort.ToString + "]")
 

@@ -101,10 +101,6 @@ Partial Public Class frmTimecode
         'make sure the guideStream cannot be started or moved out of the way
         PublicVars.guideStreamLocked = False
 
-        'guideStreamLangXml is not set elsewhere on this form or it's code files as it is not a GW channel
-        PublicVars.sGuideLangXml = myBursts.LanguageXml 'we may run into some issues here - will see - good to be able to have sub'd out streams 'controlable'
-        PublicVars.sChannelType = myBursts.ChannelType
-
         deleteStreamByLangXml(PublicVars.sGuideLangXml)
 
         closeAllStreams()
@@ -142,8 +138,10 @@ Partial Public Class frmTimecode
 
         ' InStr matches the extension text anywhere in the path, not only at the end. The branches
         ' are tried in order, so a folder named "x.tt" makes a .txt script load as timed text. The
-        ' TDS branch sets only the encoding and leaves the type as it stands.
+        ' TDS branch leaves the type UNKNOWN for LoadFromFileTDS to set from the file's headers.
         If (InStr(PublicVars.g_sFilePath.ToLower, ".tds") > 0) Or (InStr(PublicVars.g_sFilePath.ToLower, ".raw") > 0) Then
+
+            PublicVars.g_inputFileType = PublicVars.fileType.UNKNOWN
 
             PublicVars.thisFileEncoding = PublicVars.enc1252
 
@@ -208,6 +206,11 @@ Partial Public Class frmTimecode
                 End If
 
         End Select
+
+        'guideStreamLangXml is not set elsewhere on this form or it's code files as it is not a GW channel
+        PublicVars.sGuideLangXml = myBursts.LanguageXml 'we may run into some issues here - will see - good to be able to have sub'd out streams 'controlable'
+        PublicVars.sChannelType = myBursts.ChannelType
+
         If PublicVars.g_inputFileType = PublicVars.fileType.TDS_TEST_CAPTIONS Then
             selectTimecodeType(1) ' they have non drop frame TC
         End If
@@ -413,7 +416,7 @@ Partial Public Class frmTimecode
                 newitem = newitem & IIf(strBgColor <> strPrevBgColor, " *** BGCOLOR: " & aBurst.bgcolor.ToUpper & "", "")
                 strPrevBgColor = strBgColor
 
-                newitem = newitem & IIf(strFontSize <> strPrevSize, " *** SIZE: " & aBurst.fontSize.ToUpper & "", "")
+                newitem = newitem & IIf(strFontSize <> strPrevSize, " *** SIZE: " & UCase(aBurst.fontSize) & "", "")
                 strPrevSize = strFontSize
 
                 newitem = newitem & IIf(aBurst.musicWrap = True, " *** MUSICON ", "")
@@ -429,9 +432,12 @@ Partial Public Class frmTimecode
                 ' values carry over from earlier captions, so an unchanged row gets no tag.
                 For Each l As String In lines
                     ' clinesTextAlign and clinesColor are read with a 1-based row number, while
-                    ' lines() is 0-based; hence lines(index - 1) below.
-                    strAlign = aBurst.clinesTextAlign(index)
-                    strLineColor = aBurst.clinesColor(index)
+                    ' lines() is 0-based; hence lines(index - 1) below. Timed Text and TDS captions
+                    ' carry no per-row values, so their rows keep the caption's.
+                    If index <= aBurst.clinesTextAlign.Count Then
+                        strAlign = aBurst.clinesTextAlign(index)
+                        strLineColor = aBurst.clinesColor(index)
+                    End If
 
                     If strAlign <> strPrevAlign Then
                         l = l & "  #" & strAlign.ToUpper

@@ -377,12 +377,6 @@ Partial Public Class frmTimecode
 
     End Function
 
-    Private Sub DWErase()
-    End Sub
-
-    Private Sub DWText(ByVal sfoo1 As String, ByVal ifoo1 As Integer, ByVal ifoo2 As Integer)
-    End Sub
-
     Private Sub showStartupBarker(bfoo1 As Boolean)
         DataWall.showStartupBarker(True)
     End Sub

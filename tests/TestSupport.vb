@@ -37,4 +37,31 @@ Module TestSupport
         frm.prepareToLoadFile(sPath)
         Return frm.doLoadFile(False)
     End Function
+
+    ''' <summary>
+    ''' Runs act while a timer answers every message box that opens (a MsgBox would block the test)
+    ''' with reply, or lets answer handle any other modal dialog; returns the message boxes' texts.
+    ''' </summary>
+    Public Function answerDialogs(ByVal reply As DialogResult, ByVal act As Action, Optional ByVal answer As Action(Of Form) = Nothing) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                   If Not f.Modal OrElse f.DialogResult <> DialogResult.None Then Continue For
+                                   If f.GetType().Name = "MessageBoxForm" Then
+                                       texts.Add(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f))
+                                       f.DialogResult = reply
+                                   ElseIf answer IsNot Nothing Then
+                                       answer(f)
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            act()
+        Finally
+            t.Dispose()
+        End Try
+        Return texts
+    End Function
 End Module

@@ -27,7 +27,7 @@ function parseArgs(argv) {
 }
 
 // "http://localhost:80", and also what the program may really pass: "http://http://localhost:80"
-// (host setting holding a scheme) or "http://localhost:" (the SSL branch). No port means 80.
+// (host setting holding a scheme). No port means 80.
 function parseTarget(s) {
   let rest = String(s || 'localhost').trim();
   while (/^[a-z]+:\/\//i.test(rest)) rest = rest.replace(/^[a-z]+:\/\//i, '');
