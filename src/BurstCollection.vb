@@ -425,6 +425,7 @@ Public Class BurstCollection
 
                     ' The last block always gets at least one line, even if it is an empty one.
                     If myBurst.clines.Count = 0 Then myBurst.clines.Add("")
+                    myBurst.burstHtml = sTime
                     Me.Add(myBurst, sEvent)     ' last one..    ' should have F Time already known....
 
                     myBurst = New Burst         ' add a trailer burst with no data

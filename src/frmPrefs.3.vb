@@ -676,8 +676,7 @@ Partial Public Class frmPrefs
             End If
             ' For a folder on D: this builds "d:\windows". Any chosen path containing that text,
             ' such as "D:\Windows\Temp", is refused and the box keeps its previous value.
-            ' GetPathRoot must return at least three characters here, or Substring throws.
-            Dim root As String = (System.IO.Path.GetPathRoot(newDir).Substring(0, 3) + "windows").ToLower
+            Dim root As String = System.IO.Path.Combine(System.IO.Path.GetPathRoot(newDir), "windows").ToLower
             If Not newDir = "default" And newDir.ToLower.Contains(root) Then
                 MsgBox("System directories not allowed.")
                 newDir = tbPrivateDir.Text
@@ -697,7 +696,7 @@ Partial Public Class frmPrefs
             filename = System.IO.Path.GetFileName(OpenFileDialog.FileName)
             ' This applies the same system folder test to the picked file's parent directory. On
             ' refusal only the path reverts to the placeholder.
-            Dim root As String = (System.IO.Path.GetPathRoot(parent).Substring(0, 3) + "windows").ToLower
+            Dim root As String = System.IO.Path.Combine(System.IO.Path.GetPathRoot(parent), "windows").ToLower
             If Not parent = "default" And parent.ToLower.Contains(root) Then
                 MsgBox("System directories not allowed.")
                 tbLogoPath.Text = "default"

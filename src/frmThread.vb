@@ -272,7 +272,9 @@ Public Class frmThread
     Public Sub closeFormFromOutsideThread()
         bAutoReconnect = False
         tcpOut.Disconnect()
-        Me.Close()
+        ' Under Mono, Close from another thread only posts the close and returns; Invoke waits for
+        ' it, as Close does on Windows, so closes from the main window do not overlap.
+        Me.Invoke(New MethodInvoker(AddressOf Me.Close))
     End Sub
 
     Private Sub doDebug(ByVal s As String)

@@ -193,7 +193,7 @@ Partial Public Class frmTimecode
         Dim strArray() As String
 
         ' Index 0 of this array is the executable path, so the loop below starts at 1.
-        strArray = Environment.GetCommandLineArgs()
+        strArray = a_strArgs
 
         Dim dasize As Integer
         dasize = strArray.Count()
@@ -526,7 +526,7 @@ Not ipa.IsIPv6Teredo)
             Dim fn As String = wd & "cctheater.log"
             ' A missing or unreadable log makes LoadFile throw; the catch then also skips the
             ' STARTING entry.
-            frmEventLog.rtbLog.LoadFile(fn)
+            frmEventLog.rtbLog.LoadFile(fn, RichTextBoxStreamType.RichText)
             frmEventLog.Text = fn
             frmEventLog.rtbLog.SelectionStart = frmEventLog.rtbLog.TextLength
             frmEventLog.rtbLog.ScrollToCaret()

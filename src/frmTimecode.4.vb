@@ -281,7 +281,7 @@ Partial Public Class frmTimecode
         Try
             frmEventLog.Owner = Nothing
             log("TERMINATING - CCTheater" & vbNewLine)
-            frmEventLog.rtbLog.SaveFile(Path.GetTempPath & "cctheater.log")
+            frmEventLog.rtbLog.SaveFile(Path.GetTempPath & "cctheater.log", RichTextBoxStreamType.RichText)
         Catch ex As Exception
 
         End Try

@@ -15,7 +15,7 @@ Public Class DataWallTests
     Public Sub New()
         File.Delete(sLink)
         socat = Process.Start("socat", "-u pty,raw,echo=0,link=" & sLink & ",ignoreeof OPEN:" & sWall & ",creat,append")
-        For i As Integer = 1 To 100
+        For i As Integer = 1 To 250
             If File.Exists(sLink) Then Exit For
             Threading.Thread.Sleep(20)
         Next
@@ -76,6 +76,7 @@ Public Class DataWallTests
 
     <Fact>
     Public Sub OptionsTestAndClearDisplaySendRowsAndErase()
+        PublicVars.sRwcPortNumber = "9"
         mainForm().setupPrefs()
         Dim p As frmPrefs = ccTheater.My.MyProject.Forms.frmPrefs
         p.chkRWC.Checked = True
@@ -99,6 +100,8 @@ Public Class DataWallTests
         PublicVars.i_ExitDisplayTask = 2
         Try
             frm.gracefulExit()
+        Catch ex As InvalidOperationException
+            ' Application.Exit, at its end, also closes stream windows that other tests left open.
         Finally
             ' gracefulExit ends with Application.Exit: take its quit message, and leave the program
             ' as it was for the other tests.
@@ -116,7 +119,8 @@ Public Class DataWallTests
         Dim sFrame As String = "û01û20û7F/û01" & " û20 " & StrReverse(sRow) & "û01" &
             " û21 " & Space(32) & "û01 û22 " & Space(32) & "û01 û23 " & Space(32) & "û01û20û7F û01"
         ' A burst of a Line 21 script (a pop-on caption: RCL, ENM, row 15, the text, EOC), and of a
-        ' raw DataWall script.
+        ' raw DataWall script, as the Pending Caption box gets them. (Loading a script here would
+        ' also start its guide stream window on another thread.)
         For Each t As Tuple(Of PublicVars.fileType, String) In {Tuple.Create(PublicVars.fileType.TDS_LINE_21, "û14û20û14û2Eû14û70Hi youû14û2F"),
                                                                Tuple.Create(PublicVars.fileType.TDS_RWC_RAW, sFrame)}
             PublicVars.g_inputFileType = t.Item1

@@ -14,7 +14,7 @@ Public Class PrefsTests
         p.tbChannelProg.Text = "myshow"
         p.tbNodeTcpPort.Text = "7224"
         p.chkRWC.Checked = True
-        p.cmbBaud.SelectedItem = "19200"
+        p.cmbBaud.SelectedItem = "38400"
         ' The changed port asks whether to restart the text server: No.
         Assert.Equal({"One or more Server parameter has changed. Kill and restart Text Server?"},
                      answerDialogs(DialogResult.No, Sub() p.btnOK.PerformClick()))
@@ -26,7 +26,7 @@ Public Class PrefsTests
         PublicVars.readRegistryGeneral()
         Assert.Equal(7000, PublicVars.demoDelay)
         Assert.Equal(7224, PublicVars.nodeTcpPort)
-        Assert.Equal("19200", PublicVars.sRwcBaudRate)
+        Assert.Equal("38400", PublicVars.sRwcBaudRate)
 
         p = openOptions()
         Assert.Equal(7D, p.udDemoDelay.Value)

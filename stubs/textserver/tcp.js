@@ -4,6 +4,7 @@
 //   <login user=".." password=".." program=".." type=".." language=".." src=".."/>
 //   <line serverCommand="true" ...>junk</line>            server commands (logged, not shown)
 //   <line captionStyle=".." color=".." ...>TEXT</line>    captions, TEXT HTML-encoded
+//   TEXT                                                  raw sends, URL-encoded
 // Each caption is decoded and handed, with its attributes and the channel
 // "program,type,language" of that connection's login, to textServer by HTTP POST
 // /caption?channel=... (JSON body). Nothing is written back to the stream window: the program
@@ -115,13 +116,29 @@ const server = net.createServer((sock) => {
     handOff(channel, attrs, text);
   }
 
+  // A raw send (frmThread.sendBurst: Clear Screen, the barker, timed playback) is URL-encoded
+  // text with no markup around it. Anything else outside a message is ignored.
+  function handleRaw(raw) {
+    const s = raw.trim();
+    if (!s) return;
+    if (s.includes('<') || channel === null) { console.log('tcp: #' + id + ' ignored ' + JSON.stringify(s.slice(0, 200))); return; }
+    let text = s;
+    try { text = decodeURIComponent(s.replace(/\+/g, ' ')); } catch (e) { /* not URL-encoded: as it came */ }
+    console.log('tcp: #' + id + ' raw caption [' + channel + '] ' + JSON.stringify(text));
+    handOff(channel, {}, text);
+  }
+
   function parse() {
     for (;;) {
       const m = /<(login|line)(?=[\s\/>])/.exec(buf);
-      if (!m) { buf = buf.slice(-6); return; } // keep a possibly split "<login"
+      if (!m) { // keep what may be a split "<login" or "<line"
+        const lt = buf.lastIndexOf('<');
+        handleRaw(lt < 0 ? buf : buf.slice(0, lt));
+        buf = lt < 0 ? '' : buf.slice(lt);
+        return;
+      }
       if (m.index > 0) {
-        const junk = buf.slice(0, m.index).trim();
-        if (junk) console.log('tcp: #' + id + ' ignored ' + JSON.stringify(junk.slice(0, 200)));
+        handleRaw(buf.slice(0, m.index));
         buf = buf.slice(m.index);
       }
       const end = tagEnd(buf, 1);

@@ -1,0 +1,150 @@
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Reflection
+Imports System.Text
+
+''' <summary>
+''' The text server as the program starts it (startNodeJs: the two node programs of
+''' stubs/textserver, copied beside the executable). startNodeJs kills every node it can see: these
+''' tests run only inside the PID namespace that run-tests.sh makes.
+''' </summary>
+Public Class TextServerTests
+    Implements IDisposable
+
+    Private Const WEB As Integer = 7150
+    Private Const RAMP As Integer = 7151
+
+    Public Sub New()
+        settleStreams()
+        PublicVars.bRunNodeInternally = True
+        ' The folder beside the executable ("default") is the test runner's here.
+        PublicVars.pathToTextServer = Path.Combine(Path.GetDirectoryName(GetType(frmTimecode).Assembly.Location), "textserver")
+        PublicVars.nodeTextServerHost = "localhost"
+        PublicVars.nodeTextServerPort = WEB
+        PublicVars.nodeTcpHost = "127.0.0.1"
+        PublicVars.nodeTcpPort = RAMP
+        PublicVars.bUseSsl = False
+        PublicVars.g_iTimeSource = 1 ' manual: Send Caption sends
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        closeStreams()
+        SocketTools.SocketWrench.AcceptForTests = False
+        PublicVars.bUseSsl = False
+        mainForm().stopNodeJs()
+    End Sub
+
+    ''' <summary>
+    ''' Node processes still running. (A node killed just before its shell can linger as a zombie,
+    ''' which PID 1 of the test namespace does not reap.)
+    ''' </summary>
+    Private Shared Function nodes() As Integer
+        Return Process.GetProcessesByName("node").Count(
+            Function(p)
+                Try
+                    Return Not File.ReadAllText("/proc/" & p.Id & "/stat").Contains(") Z ")
+                Catch ex As IOException
+                    Return False
+                End Try
+            End Function)
+    End Function
+
+    Private Shared Function listening(ByVal port As Integer) As Boolean
+        Try
+            Using c As New TcpClient("127.0.0.1", port)
+                Return True
+            End Using
+        Catch ex As SocketException
+            Return False
+        End Try
+    End Function
+
+    Private Sub startTextServer()
+        mainForm().startNodeJs()
+        Assert.True(pumpUntil(Function() listening(WEB) AndAlso listening(RAMP)), "text server not listening")
+    End Sub
+
+    Private Shared Function page(ByVal sPath As String) As String
+        Using wc As New WebClient With {.Encoding = Encoding.UTF8}
+            Return wc.DownloadString("http://localhost:" & WEB & sPath)
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub StartNodeJsLeavesBothProgramsListeningAndStopNodeJsNone()
+        startTextServer()
+        Assert.Equal(2, nodes())
+        mainForm().stopNodeJs()
+        Assert.Equal(0, nodes())
+        Assert.False(listening(WEB) OrElse listening(RAMP))
+    End Sub
+
+    <Fact>
+    Public Sub KillTextServerButtonLeavesNoNode()
+        startTextServer()
+        mainForm().setupPrefs()
+        Dim p As frmPrefs = ccTheater.My.MyProject.Forms.frmPrefs
+        Assert.Equal({"Are you sure you want to kill Text Server?"}, answerDialogs(DialogResult.Yes, Sub() click(p.btnKillNode)))
+        Assert.True(pumpUntil(Function() nodes() = 0, 2000))
+        p.btnCancel.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub CaptionOfAStreamShowsOnThePagesTheMenuOpens()
+        Dim frm As frmTimecode = mainForm()
+        startTextServer()
+        SocketTools.SocketWrench.AcceptForTests = True
+        Assert.True(loadScript(writeTemp("pages" & Guid.NewGuid().ToString("N") & ".txt", "#config language=en # type=caption" & vbLf & vbLf & "Hi you" & vbLf)))
+        Dim s As frmThread = CType(frm.lbStreams.Items(0), showFormClass).theForm
+        Assert.True(pumpUntil(Function() connected(s)), "stream not connected")
+        dgv_code.dgvSetSelection(0)
+        frm.doSendCurrentCaption()
+        Dim sProjector As String = "/projector.html?channel=show,caption,en"
+        Assert.True(pumpUntil(Function() page(sProjector).Contains(">Hi you</div>")), page(sProjector))
+        Assert.Contains(">Hi you</div>", page("/mobile"))
+        ' Clear Screen (a raw send) empties the page.
+        frm.clearScreen()
+        Assert.True(pumpUntil(Function() page(sProjector).Contains("<div class=""cap"" style=""""></div>")), page(sProjector))
+
+        ' Under Mono, Process.Start of an address that no browser takes runs the file of that name
+        ' in the working folder, if there is one: such a file stands in for the browser here.
+        Dim sDir As String = Path.GetDirectoryName(writeTemp("opened.log", ""))
+        Dim sLog As String = Path.Combine(sDir, "opened.log")
+        Dim sWas As String = Directory.GetCurrentDirectory()
+        For Each sPage As String In {"/mobile", "/hybrid", sProjector}
+            Dim sFile As String = Path.Combine(sDir, "http:/localhost:" & WEB & sPage)
+            Directory.CreateDirectory(Path.GetDirectoryName(sFile))
+            File.WriteAllText(sFile, "#!/bin/sh" & vbLf & "echo ""$0"" >> '" & sLog & "'" & vbLf)
+            Process.Start("chmod", "+x '" & sFile & "'").WaitForExit()
+        Next
+        Directory.SetCurrentDirectory(sDir)
+        Try
+            frm.OpenMobilePageToolStripMenuItem.PerformClick()
+            frm.OpenHybridPageToolStripMenuItem.PerformClick()
+            Try
+                frm.OpenProjectorPageToolStripMenuItem.PerformClick()
+            Catch ex As ArgumentException When ex.Message = "Process 'CC Theater' was not found."
+                ' After opening the page it brings "CC Theater" back to the front (AppActivate),
+                ' which Mono's runtime looks for among the shown forms: the tests show none.
+            End Try
+            Assert.True(pumpUntil(Function() File.ReadAllLines(sLog).Length = 3, 3000))
+        Finally
+            Directory.SetCurrentDirectory(sWas)
+        End Try
+        Dim prefix As String = sDir & "/http://localhost:" & WEB
+        Assert.Equal({prefix & "/mobile", prefix & "/hybrid", prefix & sProjector}, File.ReadAllLines(sLog))
+    End Sub
+
+    <Fact>
+    Public Sub WithSslTheRampStillReachesTheTextServer()
+        PublicVars.bUseSsl = True
+        PublicVars.sslPort = 7152
+        startTextServer()
+        Using c As New TcpClient("127.0.0.1", RAMP)
+            Dim b As Byte() = Encoding.UTF8.GetBytes("<login user=""tcp"" password="""" program=""show"" type=""caption"" language=""fr"" src=""""/>" &
+                "<line captionStyle=""popon"" color=""White"">&lt;span&gt;Hi you&lt;/span&gt;</line>")
+            c.GetStream().Write(b, 0, b.Length)
+            Assert.True(pumpUntil(Function() page("/projector.html?channel=show,caption,fr").Contains(">Hi you</div>"), 3000))
+        End Using
+    End Sub
+End Class
