@@ -65,6 +65,7 @@ Partial Public Class frmTimecode
                 Exit While
             End If
         End While
+        f.Close()
     End Sub
     Private Sub addDVSAudioStreamStub()
         Dim s As showFormClass
