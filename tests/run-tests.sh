@@ -15,11 +15,14 @@ exec unshare -fp --mount-proc bash -c '
   passed=0; failed=0
   for c in $CLASSES; do
     # Fresh settings (My.Settings user.config) and temp folder for every class.
+    # A class passes on its runner summary (Mono may still crash in a finalizer after it).
+    out=$(mktemp)
     XDG_DATA_HOME=$(mktemp -d) XDG_CONFIG_HOME=$(mktemp -d) TMPDIR=$(mktemp -d) \
     DISPLAY=:$D LD_PRELOAD=$PWD/bin/ptyioctl.so timeout -s KILL 600 mono \
       "$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
       bin/Debug/net48/ccTheater.Tests.dll -parallel none -noappdomain -class "ccTheater.Tests.$c" "$@" \
-      && passed=$((passed + 1)) || { failed=$((failed + 1)); echo "$c: FAILED"; }
+      > $out 2>&1; cat $out
+    grep -q "Total: [1-9][0-9]*, Errors: 0, Failed: 0," $out && passed=$((passed + 1)) || { failed=$((failed + 1)); echo "$c: FAILED"; }
   done
   echo "classes: $passed passed, $failed failed"
   [ $failed = 0 ]' run-tests "$@"
