@@ -132,7 +132,8 @@ Public Class TextServerTests
             Directory.SetCurrentDirectory(sWas)
         End Try
         Dim prefix As String = sDir & "/http://localhost:" & WEB
-        Assert.Equal({prefix & "/mobile", prefix & "/hybrid", prefix & sProjector}, File.ReadAllLines(sLog))
+        ' (The three "browsers" run side by side, so their lines come in any order.)
+        Assert.Equal({prefix & "/hybrid", prefix & "/mobile", prefix & sProjector}, File.ReadAllLines(sLog).OrderBy(Function(x) x, StringComparer.Ordinal))
     End Sub
 
     <Fact>
