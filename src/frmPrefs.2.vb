@@ -90,11 +90,7 @@ Partial Public Class frmPrefs
         ' STB 1, CLS 2, and 0 when none is checked.
         i_ExitDisplayTask = IIf(rbExitDispNOP.Checked, 0, IIf(rbExitDispSTB.Checked, 1, IIf(rbExitDispCLS.Checked, 2, 0)))
         bRwcAvailable = chkRWC.Checked
-        sRwcPortNumber = (cmbPort.SelectedIndex + 1).ToString
-        sRwcBaudRate = cmbBaud.SelectedItem.ToString
-        sRwcParity = cmbParity.SelectedItem.ToString
-        sRwcDataBits = (cmbDataBits.SelectedIndex + 5).ToString
-        sRwcStopBits = cmbStopBits.SelectedItem.ToString
+        copySerialSettings()
         bObfuscate = IIf(chkObfuscate.Checked, True, False) 'need to set this globally so format() routine still works after cancel edit
         iObfuscateType = lbObfuscateType.SelectedIndex
 
@@ -262,13 +258,18 @@ Partial Public Class frmPrefs
         frmTimecode.UIthisCaption("")
     End Sub
 
-    ' test the DataWall Display
-    Public Sub testDisplay()
+    ' the DataWall serial settings chosen in the form
+    Private Sub copySerialSettings()
         sRwcPortNumber = (cmbPort.SelectedIndex + 1).ToString
         sRwcBaudRate = cmbBaud.SelectedItem.ToString
         sRwcParity = cmbParity.SelectedItem.ToString
         sRwcDataBits = (cmbDataBits.SelectedIndex + 5).ToString
         sRwcStopBits = cmbStopBits.SelectedItem.ToString
+    End Sub
+
+    ' test the DataWall Display
+    Public Sub testDisplay()
+        copySerialSettings()
         Format(sRwcBaudRate & "," & Mid(sRwcParity, 1, 1) & "," & sRwcDataBits & "," & sRwcStopBits, "")
 
         Dim colPorts As String() = System.IO.Ports.SerialPort.GetPortNames
