@@ -275,11 +275,7 @@ Friend Module CaptioningSupport
     End Function
 
     Public Sub waitForStreamsToClose(ByVal frm As frmTimecode)
-        Dim sw As Stopwatch = Stopwatch.StartNew()
-        While frm.lbStreams.Items.Count > 0 AndAlso sw.ElapsedMilliseconds < 8000
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        End While
+        pumpUntil(Function() frm.lbStreams.Items.Count = 0)
     End Sub
 
     ''' <summary>

@@ -171,17 +171,6 @@ Public Class StreamTests
 End Class
 
 Friend Module StreamSupport
-    ''' <summary>Waits (pumping this thread's messages) until cond holds; False after ms.</summary>
-    Public Function pumpUntil(ByVal cond As Func(Of Boolean), Optional ByVal ms As Integer = 8000) As Boolean
-        Dim sw As Stopwatch = Stopwatch.StartNew()
-        Do
-            If cond() Then Return True
-            Application.DoEvents()
-            Thread.Sleep(10)
-        Loop While sw.ElapsedMilliseconds < ms
-        Return cond()
-    End Function
-
     ''' <summary>Clicks a button of the main window (which the tests do not show, so PerformClick would not).</summary>
     Public Sub click(ByVal b As Button)
         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(b, {EventArgs.Empty})

@@ -64,4 +64,15 @@ Module TestSupport
         End Try
         Return texts
     End Function
+
+    ''' <summary>Waits (pumping this thread's messages) until cond holds; False after ms.</summary>
+    Public Function pumpUntil(ByVal cond As Func(Of Boolean), Optional ByVal ms As Integer = 8000) As Boolean
+        Dim sw As Stopwatch = Stopwatch.StartNew()
+        Do
+            If cond() Then Return True
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop While sw.ElapsedMilliseconds < ms
+        Return cond()
+    End Function
 End Module

@@ -30,7 +30,7 @@ Public Class ZoomTests
         ' The script's stream, closed as File > Exit closes it.
         PublicVars.guideStreamLocked = False
         GetType(frmTimecode).GetMethod("closeAllStreams", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mainForm(), Nothing)
-        waitFor(Function() mainForm().lbStreams.Items.Count = 0)
+        pumpUntil(Function() mainForm().lbStreams.Items.Count = 0, 5000)
         SocketTools.SocketWrench.AcceptForTests = False
         If standIn IsNot Nothing AndAlso Not standIn.HasExited Then
             standIn.Kill()
@@ -59,15 +59,6 @@ Public Class ZoomTests
         Return PublicVars.g_zoomForm
     End Function
 
-    Private Function waitFor(ByVal cond As Func(Of Boolean)) As Boolean
-        Dim sw As Stopwatch = Stopwatch.StartNew()
-        Do Until cond() OrElse sw.ElapsedMilliseconds > 5000
-            Application.DoEvents()
-            Thread.Sleep(10)
-        Loop
-        Return cond()
-    End Function
-
     <Fact>
     Public Sub ThreeSendsArriveAsCaptions1To3AndTheWindowShowsTheNextNumber()
         startStandIn()
@@ -82,7 +73,7 @@ Public Class ZoomTests
         For i As Integer = 2 To 4
             frm.doSendCurrentCaption()
             Dim sNext As String = CStr(i)
-            Assert.True(waitFor(Function() z.tbNextSeqNum.Text = sNext), "no reply to send " & (i - 1))
+            Assert.True(pumpUntil(Function() z.tbNextSeqNum.Text = sNext, 5000), "no reply to send " & (i - 1))
         Next
         ' Garbled by demo mode: the licence is in force.
         Assert.Equal("1" & vbTab & "en-US" & vbTab & """Hewwo dewe.""" & vbLf &
@@ -104,9 +95,9 @@ Public Class ZoomTests
         z.tbToken.Text = sToken
         dgv_code.dgvSetSelection(0)
         frm.doSendCurrentCaption()
-        Assert.True(waitFor(Function() z.tbNextSeqNum.Text = "2"))
+        Assert.True(pumpUntil(Function() z.tbNextSeqNum.Text = "2", 5000))
         frm.doSendCurrentCaption()
-        Assert.True(waitFor(Function() z.tbNextSeqNum.Text = "3"))
+        Assert.True(pumpUntil(Function() z.tbNextSeqNum.Text = "3", 5000))
         Assert.Equal("1" & vbTab & "en-US" & vbTab & """Hewwo dewe.""" & vbLf &
                      "2" & vbTab & "en-US" & vbTab & """Hi you""" & vbLf, New WebClient().DownloadString(sToken))
     End Sub
