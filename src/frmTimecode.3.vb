@@ -754,7 +754,8 @@ Not ipa.IsIPv6Teredo)
     '-----------------------
 
     Public Sub makeMLB()
-
+        ' The grid is emptied here; a successful load then fills it with its captions.
+        dgv_code.dgvClear()
     End Sub
 
     '-----------------------

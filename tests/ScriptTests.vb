@@ -54,6 +54,18 @@ Public Class ScriptTests
         Assert.Equal("Raw Reel", frm.tbProgram.Text)
     End Sub
 
+    ''' <summary>An empty script after a good one: its message, and no rows of the good one left in the grid.</summary>
+    <Fact>
+    Public Sub EmptyScriptAfterAGoodOneLeavesAnEmptyGrid()
+        Assert.True(openAnswered(writeTemp("good.txt", "Hi you" & vbLf & vbLf & "Big dog" & vbLf)))
+        Assert.Equal(2, PublicVars.dgv.Rows.Count)
+        Dim sPrompt As String = Nothing
+        answerDialogs(DialogResult.OK, Sub() Assert.False(loadScript(writeTemp("empty.txt", ""))),
+                      Sub(f) answerOnce(f, Sub() sPrompt = f.Text))
+        Assert.Equal("No Content in File", sPrompt)
+        Assert.Equal(0, PublicVars.dgv.Rows.Count)
+    End Sub
+
     ''' <summary>An offset file beside the script: Offset and Earlier move the captions earlier, Later later.</summary>
     <Fact>
     Public Sub OffsetFileBesideTheScriptSetsTheOffset()
