@@ -509,6 +509,8 @@ Partial Public Class frmTimecode
             End If
             sendManualIthBurstToStreams(laidx)
             UIthisCaption(mb.burstPlainText)
+            ' The DataWall takes its rows at <br>; the caption's lines are joined with line feeds.
+            sendManualBurstToRWC(mb.burstPlainText.Replace(vbLf, "<br>"))
 
             'Update dgv.
             If bDemoMode Then
@@ -540,6 +542,7 @@ Partial Public Class frmTimecode
             ' clines is indexed from 1. Each send shows one line, and the row advances only with
             ' the last line. Example: a 3-line monologue takes 3 sends on the same row.
             UIthisCaption(mb.clines(iMonologueLine).ToString)
+            sendManualBurstToRWC(mb.clines(iMonologueLine).ToString)
             If iMonologueLine < mb.clines.Count Then
                 iMonologueLine += 1
             Else

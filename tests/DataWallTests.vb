@@ -113,6 +113,32 @@ Public Class DataWallTests
         Assert.EndsWith(row(1, "Hi you") & sErase, wall(sErase))
     End Sub
 
+    ''' <summary>
+    ''' Send Caption puts the caption's rows on the wall, and a monologue line as its one row,
+    ''' garbled by demo mode; with the DataWall off a send writes nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub SendCaptionShowsTheCaptionOnTheWallOnlyWhenItIsOn()
+        Dim frm As frmTimecode = mainForm()
+        Assert.True(openAnswered(writeTemp("wall.txt", "#config language=en # type=caption" & vbLf & vbLf &
+            "Hello there." & vbLf & "Really" & vbLf & vbLf & "#mono" & vbLf & "Hi you" & vbLf & "Big dog" & vbLf)))
+        frm.selectTimecodeType(1) ' manual: Send Caption sends
+        frm.setRWCserialParams()
+        frm.SerialRWC.Open()
+        PublicVars.bScreenIsBlank = False
+        Try
+            PublicVars.bRwcAvailable = False
+            frm.doSendCurrentCaption()
+            dgv_code.dgvSetSelection(0)
+            PublicVars.bRwcAvailable = True
+            frm.doSendCurrentCaption()
+            frm.doSendCurrentCaption()
+        Finally
+            PublicVars.bRwcAvailable = False
+        End Try
+        Assert.Equal(sErase & row(1, "Hewwo dewe.") & row(2, "Weawwy") & sErase & row(1, "Hi you"), wall(row(1, "Hi you")))
+    End Sub
+
     <Fact>
     Public Sub TdsLine21AndRawDataDecodeToThePendingCaption()
         Dim sRow As String = "Hi you" & Space(26)
