@@ -129,9 +129,9 @@ Public Class frmEditor
 
     Private Function myMatchEvalForSynthetic(ByVal m As Object) As String
         Dim s As String
-        ' Example: the third block starting HELLO becomes CRLF CRLF ;[3] CRLF HELLO, whatever line
-        ' breaks the input used.
-        s = vbCrLf + vbCrLf + ";[" + mecount.ToString + "]" + vbCrLf + m.groups(1).ToString
+        ' Example: the third block starting HELLO becomes LF LF ;[3] LF HELLO, whatever line
+        ' breaks the input used; the editor's text holds line feeds only.
+        s = vbLf + vbLf + ";[" + mecount.ToString + "]" + vbLf + m.groups(1).ToString
         mecount += 1
         Return s
     End Function
@@ -140,7 +140,7 @@ Public Class frmEditor
         Dim sPrefix As String = tbPrefix.Text
         Dim s As String
         ' The prefix is read at each match; with 1- the blocks become ;1-1, ;1-2 and so on.
-        s = vbCrLf + vbCrLf + ";" + sPrefix + mecount.ToString + vbCrLf + m.groups(1).ToString
+        s = vbLf + vbLf + ";" + sPrefix + mecount.ToString + vbLf + m.groups(1).ToString
         mecount += 1
         Return s
     End Function

@@ -681,7 +681,8 @@ update_dgv:
         Dim r As StreamReader = New StreamReader(sfilename, System.Text.Encoding.UTF8)
         Dim everything As String = r.ReadToEnd()
         frmEditor.rtbFile.Font = New System.Drawing.Font("Courier New", 9)
-        frmEditor.rtbFile.Text = everything
+        ' The editor holds line feeds only, as Windows' RichTextBox gives its text back.
+        frmEditor.rtbFile.Text = everything.Replace(vbCrLf, vbLf)
         r.Close()
 
         frmEditor.addNumbers()

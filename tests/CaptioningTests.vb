@@ -198,7 +198,10 @@ Public Class CaptioningTests
             Assert.Equal("Same again", ed.rtbFile.SelectedText)
             ed.tbPrefix.Text = "7-"
             ed.btnRenumber.PerformClick()
-            Assert.Contains(";7-1", ed.rtbFile.Text)
+            ' One number line a caption, above its ;[n] marker.
+            Assert.Equal({";7-1", ";7-2", ";7-3", ";7-4", ";7-5"},
+                         ed.rtbFile.Text.Split(CChar(vbLf)).Where(Function(l) l.StartsWith(";7-")))
+            Assert.Contains(";7-2" & vbLf & ";[2]" & vbLf & "#PreShowStart", ed.rtbFile.Text)
             ed.rtbFile.Text = ed.rtbFile.Text.Replace("Same again", "Yo yo")
             answerDialogs(DialogResult.OK, Sub()
                                                ed.btnSave.PerformClick()
@@ -206,6 +209,7 @@ Public Class CaptioningTests
                                            End Sub)
             Dim sSaved As String = File.ReadAllText(sPath)
             Assert.DoesNotContain(";[", sSaved)
+            Assert.DoesNotContain(vbCr & vbCr, sSaved)
             Assert.Contains("Yo yo", sSaved)
             Assert.Equal("Yo yo", frm.myBursts.getIthBurst(3).clines(1))
             Assert.Equal(5, PublicVars.dgv.Rows.Count)
