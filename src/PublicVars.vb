@@ -572,6 +572,19 @@ Public Module PublicVars
 
 
   ''' <summary>
+  ''' Opens an address in the default browser: on Unix through xdg-open, with "/" for each "\",
+  ''' elsewhere through Process.Start.
+  ''' </summary>
+  Public Sub openInBrowser(ByVal sAddress As String)
+    If Environment.OSVersion.Platform = PlatformID.Unix Then
+      Process.Start("xdg-open", """" & sAddress.Replace("\", "/") & """")
+    Else
+      Process.Start(sAddress)
+    End If
+  End Sub
+
+
+  ''' <summary>
   ''' Unknown numbers map to "popon", while etoiCaptionStyle maps unknown text to NONE. A round trip
   ''' therefore normalises spellings: "popup" comes back as "popon".
   ''' </summary>

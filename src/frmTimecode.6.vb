@@ -510,7 +510,7 @@ Partial Public Class frmTimecode
     Public Sub doHelp()
         If System.IO.File.Exists(Application.StartupPath & "\Help\index.html") Then
             Try
-                Process.Start("file://" & Application.StartupPath & "\Help\index.html")
+                openInBrowser("file://" & Application.StartupPath & "\Help\index.html")
             Catch ex As Exception
             End Try
         Else
@@ -647,7 +647,7 @@ Partial Public Class frmTimecode
         p = "http://localhost" & sNN & "/projector.html" & _
         "?channel=" & ProgNameHardwired & ",caption," & sLangXml
 
-        Process.Start(p)
+        openInBrowser(p)
         ' This brings this window back to the front after the page opens.
         Activate()
         AppActivate("CC Theater")

@@ -193,8 +193,8 @@ Partial Public Class frmTimecode
         Dim sPort As String
         ' Port 80 is the HTTP default, so it is left out of the URL.
         sPort = IIf(nodeTextServerPort = 80, "", ":" & nodeTextServerPort.ToString)
-        Process.Start("http://localhost" & sPort & "/projector")
-        ' Process.Start opens the default browser; Activate brings the console back to the front.
+        openInBrowser("http://localhost" & sPort & "/projector")
+        ' openInBrowser opens the default browser; Activate brings the console back to the front.
         Activate()
     End Sub
 
@@ -202,14 +202,14 @@ Partial Public Class frmTimecode
     Private Sub doOpenMobilePage()
         Dim sPort As String
         sPort = IIf(nodeTextServerPort = 80, "", ":" & nodeTextServerPort.ToString)
-        Process.Start("http://localhost" & sPort & "/mobile")
+        openInBrowser("http://localhost" & sPort & "/mobile")
         Activate()
     End Sub
 
     Private Sub doOpenHybridPage()
         Dim sPort As String
         sPort = IIf(nodeTextServerPort = 80, "", ":" & nodeTextServerPort.ToString)
-        Process.Start("http://localhost" & sPort & "/hybrid")
+        openInBrowser("http://localhost" & sPort & "/hybrid")
 
         Activate()
     End Sub

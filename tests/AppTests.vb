@@ -119,10 +119,15 @@ Public Class AppTests
         Assert.False(a.Visible)
     End Sub
 
-    ''' <summary>F1 and Help open Help\index.html beside the executable; the build puts it there, and it tells what each menu item does.</summary>
+    ''' <summary>F1 opens Help\index.html beside the executable in the browser; the build puts it there, and it tells what each menu item does.</summary>
     <Fact>
-    Public Sub HelpPageShipsBesideTheProgramAndNamesEveryMenuItem()
-        Dim sPage As String = File.ReadAllText(Path.Combine(Path.GetDirectoryName(GetType(frmTimecode).Assembly.Location), "Help", "index.html"))
+    Public Sub F1OpensTheHelpPageBesideTheProgramThatNamesEveryMenuItem()
+        Dim sLog As String = recordBrowser()
+        pressKey(mainForm(), Keys.F1)
+        Assert.True(pumpUntil(Function() File.ReadAllText(sLog) <> "", 5000))
+        Dim sHelp As String = Path.Combine(Path.GetDirectoryName(GetType(frmTimecode).Assembly.Location), "Help", "index.html")
+        Assert.Equal("file://" & sHelp & vbLf, File.ReadAllText(sLog))
+        Dim sPage As String = File.ReadAllText(sHelp)
         Using designed As New frmTimecode() ' the menus as designed, before a toggle renames an item
             For Each top As ToolStripMenuItem In designed.MenuStrip1.Items
                 If Not top.Available Then Continue For

@@ -31,6 +31,18 @@ Module TestSupport
         Return sPath
     End Function
 
+    ''' <summary>
+    ''' Sets BROWSER, the browser that xdg-open starts, to a script that records each address it
+    ''' is given; returns the file it records them in.
+    ''' </summary>
+    Public Function recordBrowser() As String
+        Dim sLog As String = writeTemp("opened.log", "")
+        Dim sBrowser As String = writeTemp("browser", "#!/bin/sh" & vbLf & "echo ""$1"" >> '" & sLog & "'" & vbLf)
+        Process.Start("chmod", "+x '" & sBrowser & "'").WaitForExit()
+        Environment.SetEnvironmentVariable("BROWSER", sBrowser)
+        Return sLog
+    End Function
+
     ''' <summary>Loads a script as File > Open does once the file is chosen.</summary>
     Public Function loadScript(ByVal sPath As String) As Boolean
         Dim frm As frmTimecode = mainForm()

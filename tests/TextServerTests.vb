@@ -101,39 +101,29 @@ Public Class TextServerTests
         frm.doSendCurrentCaption()
         Dim sProjector As String = "/projector.html?channel=show,caption,en"
         Assert.True(pumpUntil(Function() page(sProjector).Contains(">Hi you</div>")), page(sProjector))
-        Assert.Contains(">Hi you</div>", page("/mobile"))
-        ' Clear Screen (a raw send) empties the page.
-        frm.clearScreen()
-        Assert.True(pumpUntil(Function() page(sProjector).Contains("<div class=""cap"" style=""""></div>")), page(sProjector))
-
-        ' Under Mono, Process.Start of an address that no browser takes runs the file of that name
-        ' in the working folder, if there is one: such a file stands in for the browser here.
-        Dim sDir As String = Path.GetDirectoryName(writeTemp("opened.log", ""))
-        Dim sLog As String = Path.Combine(sDir, "opened.log")
-        Dim sWas As String = Directory.GetCurrentDirectory()
-        For Each sPage As String In {"/mobile", "/hybrid", sProjector}
-            Dim sFile As String = Path.Combine(sDir, "http:/localhost:" & WEB & sPage)
-            Directory.CreateDirectory(Path.GetDirectoryName(sFile))
-            File.WriteAllText(sFile, "#!/bin/sh" & vbLf & "echo ""$0"" >> '" & sLog & "'" & vbLf)
-            Process.Start("chmod", "+x '" & sFile & "'").WaitForExit()
-        Next
-        Directory.SetCurrentDirectory(sDir)
+        ' The menu opens each page in the browser (BROWSER, which xdg-open starts), with the
+        ' main window shown: the projector page then brings "CC Theater" back to the front.
+        ' (Its Load, the start-up that mainForm stands for, is left out.)
+        Dim sLog As String = recordBrowser()
+        RemoveHandler frm.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), frm, "frmTimecode_Load"), EventHandler)
+        frm.Show()
         Try
             frm.OpenMobilePageToolStripMenuItem.PerformClick()
             frm.OpenHybridPageToolStripMenuItem.PerformClick()
-            Try
-                frm.OpenProjectorPageToolStripMenuItem.PerformClick()
-            Catch ex As ArgumentException When ex.Message = "Process 'CC Theater' was not found."
-                ' After opening the page it brings "CC Theater" back to the front (AppActivate),
-                ' which Mono's runtime looks for among the shown forms: the tests show none.
-            End Try
-            Assert.True(pumpUntil(Function() File.ReadAllLines(sLog).Length = 3, 3000))
+            frm.OpenProjectorPageToolStripMenuItem.PerformClick()
+            Assert.True(pumpUntil(Function() File.ReadAllLines(sLog).Length = 3, 5000))
         Finally
-            Directory.SetCurrentDirectory(sWas)
+            frm.Hide()
         End Try
-        Dim prefix As String = sDir & "/http://localhost:" & WEB
-        ' (The three "browsers" run side by side, so their lines come in any order.)
-        Assert.Equal({prefix & "/hybrid", prefix & "/mobile", prefix & sProjector}, File.ReadAllLines(sLog).OrderBy(Function(x) x, StringComparer.Ordinal))
+        Dim sWeb As String = "http://localhost:" & WEB
+        ' (The three browsers run side by side, so their lines come in any order.)
+        Assert.Equal({sWeb & "/hybrid", sWeb & "/mobile", sWeb & sProjector}, File.ReadAllLines(sLog).OrderBy(Function(x) x, StringComparer.Ordinal))
+        For Each sAddress As String In File.ReadAllLines(sLog)
+            Assert.Contains(">Hi you</div>", page(sAddress.Substring(sWeb.Length)))
+        Next
+        ' Clear Screen (a raw send) empties the page.
+        frm.clearScreen()
+        Assert.True(pumpUntil(Function() page(sProjector).Contains("<div class=""cap"" style=""""></div>")), page(sProjector))
     End Sub
 
     <Fact>

@@ -8,6 +8,8 @@ cd "$(dirname "$0")"
 dotnet build ccTheater.Tests.vbproj -nologo -v q
 # The DataWall tests send to a socat pty; this lets Mono's SerialPort open one (stubs/serial).
 gcc -shared -fPIC -o bin/ptyioctl.so ../stubs/serial/ptyioctl.c -ldl
+# The runner runs from beside the program (its StartupPath), where the build puts Help and textserver.
+cp "$HOME"/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/* bin/Debug/net48/
 export ComSpec=/bin/sh MONO_IOMAP=all
 export CLASSES=${ONLY:-$(sed -n 's/^Public Class \([A-Za-z]*Tests\).*/\1/p' *.vb)}
 exec unshare -fp --mount-proc bash -c '
@@ -19,9 +21,11 @@ exec unshare -fp --mount-proc bash -c '
     out=$(mktemp)
     XDG_DATA_HOME=$(mktemp -d) XDG_CONFIG_HOME=$(mktemp -d) TMPDIR=$(mktemp -d) \
     DISPLAY=:$D LD_PRELOAD=$PWD/bin/ptyioctl.so timeout -s KILL 600 mono \
-      "$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
+      bin/Debug/net48/xunit.console.exe \
       bin/Debug/net48/ccTheater.Tests.dll -parallel none -noappdomain -class "ccTheater.Tests.$c" "$@" \
       > $out 2>&1; cat $out
+    # A class that crashed leaves its node programs (text server, Zoom stand-in) holding their ports.
+    pkill -KILL -x node || true
     grep -q "Total: [1-9][0-9]*, Errors: 0, Failed: 0," $out
   }
   for c in $CLASSES; do
