@@ -8,11 +8,12 @@
 // Each caption is decoded and handed, with its attributes and the channel
 // "program,type,language" of that connection's login, to textServer by HTTP POST
 // /caption?channel=... (JSON body). Nothing is written back to the stream window: the program
-// only queues and drops what it reads. Built-in modules only.
+// only queues and drops what it reads. Built-in modules only, and entities.js beside it.
 'use strict';
 const net = require('net');
 const http = require('http');
 const { StringDecoder } = require('string_decoder');
+const { htmlDecode } = require('./entities');
 
 function parseArgs(argv) {
   const o = {};
@@ -41,18 +42,6 @@ function parseTarget(s) {
 const args = parseArgs(process.argv.slice(2));
 const listenPort = parseInt(args.p || args.port || '8124', 10);
 const target = parseTarget(args.textServer);
-
-function htmlDecode(s) {
-  const named = { amp: '&', lt: '<', gt: '>', quot: '"', apos: "'", nbsp: '\u00a0' };
-  return s.replace(/&(#x[0-9a-f]+|#\d+|[a-z]+);/gi, (all, e) => {
-    if (e[0] === '#') {
-      const n = e[1] === 'x' || e[1] === 'X' ? parseInt(e.slice(2), 16) : parseInt(e.slice(1), 10);
-      return n > 0 && n <= 0x10ffff ? String.fromCodePoint(n) : all;
-    }
-    const v = named[e.toLowerCase()];
-    return v === undefined ? all : v;
-  });
-}
 
 // Attributes of an opening tag; names lower-cased (the program writes both bgcolor and bgColor).
 function parseAttrs(tag) {

@@ -9,9 +9,10 @@
 //   /captions.json[?channel=...]   the same data as JSON
 //   /                              redirects to /<defaultRoute>
 // sslPort, certDir and specialDir are accepted and not used (plain HTTP only).
-// Built-in modules only.
+// Built-in modules only, and entities.js beside it.
 'use strict';
 const http = require('http');
+const { htmlDecode } = require('./entities');
 
 const args = {};
 for (let i = 2; i < process.argv.length; i++) {
@@ -32,18 +33,6 @@ function esc(s) {
   return String(s).replace(/[&<>"']/g, (c) => ({ '&': '&amp;', '<': '&lt;', '>': '&gt;', '"': '&quot;', "'": '&#39;' }[c]));
 }
 
-function entityDecode(s) {
-  const named = { amp: '&', lt: '<', gt: '>', quot: '"', apos: "'", nbsp: '\u00a0' };
-  return s.replace(/&(#x[0-9a-f]+|#\d+|[a-z]+);/gi, (all, e) => {
-    if (e[0] === '#') {
-      const n = e[1] === 'x' || e[1] === 'X' ? parseInt(e.slice(2), 16) : parseInt(e.slice(1), 10);
-      return n > 0 && n <= 0x10ffff ? String.fromCodePoint(n) : all;
-    }
-    const v = named[e.toLowerCase()];
-    return v === undefined ? all : v;
-  });
-}
-
 // The caption text is the program's own markup (<br />, <span style=..>, <pre>, <erase>).
 // Keep only its words and line breaks; everything shown is escaped again when the page is built.
 function toLines(markup) {
@@ -51,7 +40,7 @@ function toLines(markup) {
   let s = markup.replace(/<erase\s*\/?>/gi, '');
   s = s.replace(/<br\s*\/?>/gi, '\n').replace(/<\/?(p|div)\b[^>]*>/gi, '\n');
   s = s.replace(/<\/?[a-zA-Z!][^>]*>/g, '');
-  s = entityDecode(s).replace(/\r\n?/g, '\n');
+  s = htmlDecode(s).replace(/\r\n?/g, '\n');
   const lines = s.split('\n').map((l) => l.replace(/\s+$/, ''));
   while (lines.length && !lines[0].trim()) lines.shift();
   while (lines.length && !lines[lines.length - 1].trim()) lines.pop();
