@@ -191,9 +191,10 @@ Public Class BurstCollection
         TAG_TIME = LABEL_TIME_IBM
         TAG_BURST = LABEL_DATA_IBM
 
+        Dim objReader As IO.StreamReader = Nothing
         Try
             Dim sLine As String
-            Dim objReader As New IO.StreamReader(theFile, someEnc)
+            objReader = New IO.StreamReader(theFile, someEnc)
             Do While Not objReader.EndOfStream
                 sLine = objReader.ReadLine
                 If InStr(1, LCase(LTrim(RTrim(sLine))), LCase("øBeginHeaders")) > 0 Then
@@ -210,9 +211,11 @@ Public Class BurstCollection
                     Return True
                 End If
             Loop
+            objReader.Close()
             MsgBox("BurstCollection: determineLabelTypes, bad return 1")
             Return False
         Catch ex As Exception
+            If objReader IsNot Nothing Then objReader.Close()
             Return False
         End Try
 
@@ -245,10 +248,10 @@ Public Class BurstCollection
             bFirstOne = True
             m_FilePath = theFile
 
-
+            Dim objReader As IO.StreamReader = Nothing
             Try
 
-                Dim objReader As New IO.StreamReader(theFile, someEnc)
+                objReader = New IO.StreamReader(theFile, someEnc)
                 bFoundTheHeader = False
                 m_sMessages = ""
                 bStartData = False
@@ -442,6 +445,7 @@ Public Class BurstCollection
                 End If
 
             Catch ex As Exception
+                If objReader IsNot Nothing Then objReader.Close()
                 bRetVal = False
             End Try
         End If
@@ -562,24 +566,25 @@ Public Class BurstCollection
 
                 Select Case xmlChildNode.LocalName
 
-                    ' The HTML form keeps italic spans and turns <br> into "<br />". The plain
-                    ' form drops all styling and turns <br> into CrLf.
+                    ' The HTML form keeps italic spans, keeps its text escaped ("&amp;") and turns
+                    ' <br> into "<br />". The plain form drops all styling, unescapes the text and
+                    ' turns <br> into CrLf.
                     Case "#text"
-                        myXmlString = myXmlString & xmlChildNode.InnerText
+                        myXmlString = myXmlString & Security.SecurityElement.Escape(xmlChildNode.InnerText)
                         myXmlString2 = myXmlString2 & xmlChildNode.InnerText
                     Case "span"
                         Dim xmlSpanAttrib As Xml.XmlNode = xmlChildNode.Attributes.GetNamedItem("tts:fontStyle")
                         If Not IsNothing(xmlSpanAttrib) Then
                             If xmlSpanAttrib.Value = "italic" Then
-                                myXmlString = myXmlString & "<span style=""font-style:italic; "">" & xmlChildNode.InnerText & "</span>"
+                                myXmlString = myXmlString & "<span style=""font-style:italic; "">" & Security.SecurityElement.Escape(xmlChildNode.InnerText) & "</span>"
                                 myXmlString2 = myXmlString2 & xmlChildNode.InnerText
                             Else
-                                myXmlString = myXmlString & xmlChildNode.InnerText
+                                myXmlString = myXmlString & Security.SecurityElement.Escape(xmlChildNode.InnerText)
                                 myXmlString2 = myXmlString2 & xmlChildNode.InnerText
                             End If
 
                         Else
-                            myXmlString = myXmlString & xmlChildNode.InnerText
+                            myXmlString = myXmlString & Security.SecurityElement.Escape(xmlChildNode.InnerText)
                             myXmlString2 = myXmlString2 & xmlChildNode.InnerText
                         End If
                     Case "br"
@@ -600,9 +605,10 @@ Public Class BurstCollection
 
             ' test for less than 3 frames duration and skip it if so ------
             SubtractTC(sLastButOne, sTimeFromChild, sSaveFrom)
-            If sLastButOne <= "00:00:00:03" Then        ' less than 3 frames - look back at it all critically
+            If sLastButOne <= "00:00:00:03" And Me.Count > 0 Then        ' less than 3 frames - look back at it all critically
                 ' When the gap is three frames or less, the blank clearing block added for the
-                ' previous end is removed, so the two captions run back to back.
+                ' previous end is removed, so the two captions run back to back. A first caption
+                ' has no such block before it.
                 Me.Remove(CInt(Me.Count))
             End If
             Me.Add(myBurst)
@@ -675,8 +681,8 @@ Public Class BurstCollection
 
             Dim sBef As String = Mid(sTimeFromChild, 1, 8)
             Dim sAft As String = Mid(sTimeFromChild, 9)
-            ' The fraction is always scaled at 30 fps here, whatever g_nFileFPS holds.
-            sAft = Format$(Math.Round(Val(sAft) * 30), ":00")           ' FPS value from subs?
+            ' The fraction is scaled at g_nFileFPS, as loadFromTT does.
+            sAft = Format$(Math.Round(Val(sAft) * g_nFileFPS), ":00")
             sTimeFromChild = sBef & sAft
 
             If Not anOffset Is Nothing AndAlso anOffset.isOffset Then
@@ -693,7 +699,7 @@ Public Class BurstCollection
 
             sBef = Mid(sDurationFromChild, 1, 8)
             sAft = Mid(sDurationFromChild, 9)
-            sAft = Format$(Math.Round(Val(sAft) * 30), ":00")           ' FPS value from subs?
+            sAft = Format$(Math.Round(Val(sAft) * g_nFileFPS), ":00")
             sDurationFromChild = sBef & sAft
             If Not anOffset Is Nothing AndAlso anOffset.isOffset Then
                 If anOffset.type = offsetType.LATER Then
@@ -899,7 +905,7 @@ Public Class BurstCollection
                         ent = sNew
                     End If
 
-                    sSample = sNew.Trim() & " "          ' need a delimiting white char at the end of my string
+                    sSample = ent.Trim() & " "          ' need a delimiting white char at the end of my string
                     sNew = ""
 
                     If (sSample.Contains("#bgcolor")) Then

@@ -92,7 +92,7 @@ Module Line21ToDataWall
     ''' arrive as two calls: the first byte (0x10–0x1F) is held in ctrlB1 until the second byte
     ''' arrives.
     ''' </summary>
-    Function L21Decode(inString As String, outString As String) As Integer
+    Function L21Decode(inString As String, ByRef outString As String) As Integer
         Dim useChars As String
         Dim extB1 As String
         Dim extB2 As String
@@ -113,7 +113,7 @@ Module Line21ToDataWall
         ' lands on the iMusicSub slot only if iMusicSub is one character long. itoiDW later turns
         ' that value into Chr(127).
         useChars = "®°½¿™¢£" & PublicVars.iMusicSub & "à èâêîôû"
-        extB1 = "ÁÉÓÚÜü‘¡*'—©?•""ÀÂÇÈÊËëÎÏïÔÙùÛ«»"
+        extB1 = "ÁÉÓÚÜü‘¡*'—©?•""""ÀÂÇÈÊËëÎÏïÔÙùÛ«»"
         extB2 = "ÃãÍÌìÒòÕõ{}\^_¦~ÄäÖöß¥¤|ÅåØø????"
 
         ' The deferred erase requested by a roll-up carriage return on the previous call.
@@ -181,6 +181,7 @@ Module Line21ToDataWall
                     If ctrlB1 <> ctrlB1o Or ctrlB2 <> ctrlB2o Then
                         Select Case Asc(ctrlB1)
                             Case &H10
+                                If Not bOnChannel Then Exit Select
                                 Select Case Asc(ctrlB2)
                                     Case 32 To 47
 
@@ -194,6 +195,7 @@ Module Line21ToDataWall
                                         r = 11 : c = Int((Asc(ctrlB2) - 80) / 2) * 4 + 1
                                 End Select
                             Case &H11
+                                If Not bOnChannel Then Exit Select
                                 Select Case Asc(ctrlB2)
                                     Case 32 To 47
                                         o = " "
@@ -224,6 +226,7 @@ Module Line21ToDataWall
                                 End Select
 
                             Case &H12
+                                If Not bOnChannel Then Exit Select
                                 Select Case Asc(ctrlB2)
                                     Case 32 To 63
                                         ' Example: second byte 32 gives character 1 of extB1.
@@ -247,6 +250,7 @@ Module Line21ToDataWall
 
                                 End Select
                             Case &H13
+                                If Not bOnChannel Then Exit Select
                                 Select Case Asc(ctrlB2)
                                     Case 32 To 63
                                         o = Mid(extB2, Asc(ctrlB2) - 31, 1)
@@ -268,7 +272,8 @@ Module Line21ToDataWall
 
                             ' Second bytes 32–47 with first byte 0x14 select CC1, and with 0x1C
                             ' select CC2. On a channel mismatch, Exit Select leaves the outer
-                            ' Select, so the command itself is skipped.
+                            ' Select, so the command itself is skipped. Every other control pair,
+                            ' like text, acts only while these last selected the decoder's channel.
                             Case &H14, &H1C ' Notes: Since this is a 2 byte control code as of now, we have to
                                 '  have a way to check both channels
                                 If Asc(ctrlB1) = &H14 Then
@@ -292,6 +297,7 @@ Module Line21ToDataWall
                                         bOnChannel = True
                                     End If
                                 End If
+                                If Not bOnChannel Then Exit Select
                                 Select Case Asc(ctrlB2)
                                     Case maxCols ' 32
                                         ' Starts pop-on loading: text now goes to non-displayed
@@ -385,6 +391,7 @@ Module Line21ToDataWall
                                         bOnChannel = True
                                     End If
                                 End If
+                                If Not bOnChannel Then Exit Select
 
                                 Select Case Asc(ctrlB2)
                                     Case maxCols ' 32
@@ -418,6 +425,7 @@ Module Line21ToDataWall
                                     Case 45 ' cr
 
                                         If iStyle = 3 Then
+                                            o = L21Mem(DM).row(r)
                                             c = 1
                                             r = 15
                                             L21Decode = 3
@@ -440,6 +448,7 @@ Module Line21ToDataWall
 
                                 End Select
                             Case &H16
+                                If Not bOnChannel Then Exit Select
                                 Select Case Asc(ctrlB2)
                                     Case 64 To 79
                                         r = 7 : c = 1 : o = " "
@@ -452,6 +461,7 @@ Module Line21ToDataWall
 
                                 End Select
                             Case &H17
+                                If Not bOnChannel Then Exit Select
                                 Select Case Asc(ctrlB2)
                                     Case 33 To 35
                                         ' Tab offsets: 33 moves right 1, 34 moves 2 and 35 moves
@@ -509,7 +519,7 @@ Module Line21ToDataWall
     ''' L21Decode, so feeding the same byte to both lets the second call see state left by the
     ''' first. bIgnoreBytes is only read here.
     ''' </summary>
-    Function L21ToDW(inString As String, outString As String) As Boolean
+    Function L21ToDW(inString As String, ByRef outString As String) As Boolean
         Dim useChars As String
         Dim o As String
         L21ToDW = False

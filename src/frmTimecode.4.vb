@@ -445,9 +445,9 @@ Partial Public Class frmTimecode
         Dim op As StreamReader
         Dim intI As Integer
 
-        ' EndsWith is a .NET method, so Option Compare Text does not apply and the check is
-        ' case-sensitive.
-        If Not (sFile.Trim.EndsWith(".cct")) Then
+        ' EndsWith is a .NET method, so Option Compare Text does not apply; it is told to ignore
+        ' case.
+        If Not (sFile.Trim.EndsWith(".cct", StringComparison.OrdinalIgnoreCase)) Then
             MsgBox("[" + sFile + "] is not a recognized CCTheater file/stream set.", MsgBoxStyle.Exclamation)
             Return False
         End If

@@ -70,9 +70,9 @@ Partial Public Class frmTimecode
 
         End If
 
-        ' String.EndsWith is case-sensitive and ignores Option Compare Text, so ".CCT" is not
-        ' routed here. A file set returns before encoding and type detection.
-        If PublicVars.g_sFilePath.Trim.EndsWith(".cct") Then
+        ' String.EndsWith ignores Option Compare Text, so it is told to ignore case. A file set
+        ' returns before encoding and type detection.
+        If PublicVars.g_sFilePath.Trim.EndsWith(".cct", StringComparison.OrdinalIgnoreCase) Then
 
             doLoadFileSet(PublicVars.g_sFilePath)
 
@@ -174,6 +174,8 @@ Partial Public Class frmTimecode
                 If Not bOK Then
 
                     doLoadFile = False
+                    makeMLB()
+                    Return False
 
                 End If
 
@@ -189,6 +191,8 @@ Partial Public Class frmTimecode
 
                 If Not bOK Then
                     doLoadFile = False
+                    makeMLB()
+                    Return False
                 End If
 
             Case PublicVars.fileType.TEXTBLANKSEPARATED
@@ -326,8 +330,8 @@ Partial Public Class frmTimecode
             End Select
 
             ' Preformatted captions keep their leading spaces for layout; the others are trimmed
-            ' on both sides.
-            strCaption = IIf(aBurst.preformat, RTrim(convertAndDecode(strCaption)), Trim(convertAndDecode(strCaption)))
+            ' on both sides. If evaluates only the branch it takes, so the caption is decoded once.
+            strCaption = If(aBurst.preformat, RTrim(convertAndDecode(strCaption)), Trim(convertAndDecode(strCaption)))
             strCaption = strCaption.Replace("<line>", "")
 
             strTmp = strCaption.Replace(vbCrLf, "")
@@ -967,8 +971,9 @@ Partial Public Class frmTimecode
             '-------- Version using the html caption with <BR /> breaks to separate the rows decoder
             ' Basic implementation here, just break the lines and transmit them
 
-            'strip out any italic and style items
-            rgCaptions = Split(htmlStripItalics(inBurst), "<br />", , CompareMethod.Text)
+            ' doLoadFile has already stripped the italic and style items (htmlStripItalics), which
+            ' also unescaped the text, so it is split as it is and not parsed as markup again
+            rgCaptions = Split(inBurst, "<br />", , CompareMethod.Text)
 
             'reset the data memory in the line21ToDataWall class instance so it can be reused to accumulate the next translation
             Line21ToDataWall.initDecoder()

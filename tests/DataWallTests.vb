@@ -154,5 +154,19 @@ Public Class DataWallTests
             Assert.Equal(PublicVars.fromReadable(sFrame), PublicVars.g_sPendingDataDW)
             Assert.StartsWith(sRow & vbCrLf & Space(32) & vbCrLf, sPending)
         Next
+
+        ' An extended character (0x12 0x30, À) takes the place of the one before it; the other
+        ' channel's codes (CC2: 0x1C) move neither the cursor nor the text of this one (CC1).
+        PublicVars.g_inputFileType = PublicVars.fileType.TDS_LINE_21
+        Line21ToDataWall.initDecoder()
+        Assert.StartsWith("HÀ you ", mainForm().convertAndDecode("û14û20û14û2Eû14û70Hiû12û30û1Cû20û1Cû70Yoû14û20 youû14û2F"))
+        ' A roll-up carriage return, in either field's code (0x14 or 0x15), hands back the row it ends.
+        For Each b1 As String In {"û14", "û15"}
+            Line21ToDataWall.initDecoder()
+            Assert.Contains("Hi you" & Space(26), mainForm().decodeL21Burst(b1 & "û25" & b1 & "û2Dû14û70Hi you" & b1 & "û2D"))
+        Next
+        Dim sOut As String = ""
+        Line21ToDataWall.L21ToDW("H", sOut)
+        Assert.Equal("H", sOut)
     End Sub
 End Class

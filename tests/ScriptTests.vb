@@ -10,12 +10,13 @@ Public Class ScriptTests
     <Fact>
     Public Sub TextScriptLoadsIntoBursts()
         Dim sPath As String = writeTemp("show.txt", "#config language=en # type=caption" & vbLf & vbLf &
-            "Hi you" & vbLf & vbLf & "; a comment" & vbLf & "Big dog" & vbLf & "on a mat" & vbLf & vbLf & "Same again" & vbLf)
+            "Hi you" & vbLf & vbLf & "; a comment" & vbLf & "Big dog" & vbLf & "on a mat" & vbLf & vbLf & "#bgcolor=#FF0000" & vbLf & "Same again" & vbLf)
         Assert.True(openAnswered(sPath))
         Dim frm As frmTimecode = mainForm()
         Assert.Equal(3L, frm.myBursts.Count())
         Assert.Equal("Hi you", frm.myBursts.getIthBurst(1).clines(1))
         Assert.Equal("on a mat", frm.myBursts.getIthBurst(2).clines(2))
+        Assert.Equal("#FF0000", frm.myBursts.getIthBurst(3).bgcolor)
         Assert.Equal(3, PublicVars.dgv.Rows.Count)
     End Sub
 
@@ -28,7 +29,7 @@ Public Class ScriptTests
         Dim rd As Func(Of String, String) = Function(s) String.Concat(s.Select(Function(ch) "û" & Hex(AscW(ch)).PadLeft(2, "0"c)))
         Dim sLine21 As String = "øBeginHeaders" & vbCrLf & "Title=Line Reel" & vbCrLf & "L21F1Stm=yes" & vbCrLf & "øBeginData" & vbCrLf &
             "ù01000100" & vbCrLf & "ú " & rd(ChrW(&H14) & " " & ChrW(&H14) & "." & ChrW(&H14) & "p") & "Hi you" & rd(ChrW(&H14) & "/") & vbCrLf &
-            "ù01000500" & vbCrLf & "ú " & rd(ChrW(&H14) & " " & ChrW(&H14) & "." & ChrW(&H14) & "p") & "Big dog" & rd(ChrW(&H14) & "/") & vbCrLf
+            "ù01000500" & vbCrLf & "ú " & rd(ChrW(&H14) & " " & ChrW(&H14) & "p") & "Yo" & rd(ChrW(&H14) & "/") & vbCrLf
         Dim rawRow As Func(Of String, String) = Function(s) StrReverse(s.PadRight(32))
         Dim sRaw As String = "øBeginHeaders" & vbCrLf & "Title=Raw Reel" & vbCrLf & "RawStm=yes" & vbCrLf & "øBeginData" & vbCrLf &
             "ù01000100" & vbCrLf & "ú XXXXYYYY" & rawRow("Hi you") & "ZZZZ" & rawRow("Yo yo") & "ZZZZ" & rawRow("") & "ZZZZ" & rawRow("") & vbCrLf
@@ -39,7 +40,7 @@ Public Class ScriptTests
             (writeTemp("kinds-fr.txt", "#config language=fr # type=caption" & vbLf & vbLf & "Hi you" & vbLf & vbLf & "Big dog" & vbLf),
                 PublicVars.fileType.TEXTBLANKSEPARATED, "French (fr) - caption", 2, 1, "Big dog"),
             (writeTemp1252("kinds.tds", CaptioningTests.TDS_TEST), PublicVars.fileType.TDS_TEST_CAPTIONS, Nothing, 4, 2, "Same again"),
-            (writeTemp1252("kinds-l21.tds", sLine21), PublicVars.fileType.TDS_LINE_21, Nothing, 3, 0, "Hi you"),
+            (writeTemp1252("kinds-l21.tds", sLine21), PublicVars.fileType.TDS_LINE_21, Nothing, 3, 1, vbLf & "Yo" & Space(30)),
             (writeTemp1252("kinds.raw", sRaw), PublicVars.fileType.TDS_RWC_RAW, Nothing, 2, 0, "Yo yo"),
             (writeTemp("kinds-en.txt", "Hi you" & vbLf), PublicVars.fileType.TEXTBLANKSEPARATED, "English (en) - caption", 1, 0, "Hi you")}
         frm.myBursts = New BurstCollection ' as at the start, with a Timed Text file opened first
@@ -64,6 +65,25 @@ Public Class ScriptTests
                       Sub(f) answerOnce(f, Sub() sPrompt = f.Text))
         Assert.Equal("No Content in File", sPrompt)
         Assert.Equal(0, PublicVars.dgv.Rows.Count)
+        ' So does a TDS file that its loader refuses: two blocks at the same time.
+        Assert.True(openAnswered(writeTemp("good2.txt", "Hi you" & vbLf)))
+        Dim sTwice As String = "øBeginHeaders" & vbCrLf & "L21F1Stm=yes" & vbCrLf & "øBeginData" & vbCrLf &
+            "ù01000100" & vbCrLf & "ú Hi" & vbCrLf & "ù01000100" & vbCrLf & "ú Yo" & vbCrLf
+        answerDialogs(DialogResult.OK, Sub() Assert.False(loadScript(writeTemp1252("twice.tds", sTwice))))
+        Assert.Equal(0, PublicVars.dgv.Rows.Count)
+    End Sub
+
+    ''' <summary>
+    ''' A Timed Text caption may begin at zero, and its text may hold escaped characters, which the
+    ''' grid shows unescaped.
+    ''' </summary>
+    <Fact>
+    Public Sub TimedTextCaptionAtZeroWithEscapedCharactersLoads()
+        Assert.True(openAnswered(writeTemp("zero.xml", "<tt xmlns=""http://www.w3.org/ns/ttml"" xml:lang=""en""><body><div>" &
+            "<p begin=""00:00:00.000"" end=""00:00:02.000"">Tom &amp; Jerry<br/>a &lt; b</p></div></body></tt>")))
+        Assert.Equal(2, PublicVars.dgv.Rows.Count)
+        Assert.Contains("Tom & Jerry", PublicVars.dgv.Rows(0).Cells(0).Value.ToString())
+        Assert.Contains("a < b", PublicVars.dgv.Rows(0).Cells(0).Value.ToString())
     End Sub
 
     ''' <summary>An offset file beside the script: Offset and Earlier move the captions earlier, Later later.</summary>
