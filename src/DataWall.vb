@@ -83,7 +83,7 @@ Module DataWall
             Dim i As Integer
             Dim erasestr As String = Space(DEVICEWIDTH)
             DWDim()
-            For i = 1 To (MAXDWROWS - 1)
+            For i = 1 To MAXDWROWS
                 DWText(erasestr, i, 1)
             Next
             DWBright()

@@ -1295,7 +1295,7 @@ Public Module PublicVars
     Dim i As Integer = 1
     Dim j As Integer = 1
     Dim sub1 As String
-    Buffer.used = 0
+    theStartupBarker.used = 0
 
 
     Dim savej As Integer = 0
@@ -1328,7 +1328,7 @@ Public Module PublicVars
     Dim i As Integer = 1
     Dim j As Integer = 1
     Dim sub1 As String
-    Buffer.used = 0
+    theRandomMessage.used = 0
 
     ' Self-closing break tags are rewritten first so the single "<br>" search below covers all
     ' three forms. Replace is case-sensitive, so only these lowercase spellings are rewritten.

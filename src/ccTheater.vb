@@ -78,20 +78,24 @@ Public Class MLListBox
                 Dim str As String = Me.Items(e.Index).ToString()
                 If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
 
-                    e.Graphics.FillRectangle(New SolidBrush(Me.highlightBackColor), e.Bounds)
-                    e.Graphics.DrawString(str, Me.Font, New SolidBrush(Me.highlightForeColor), e.Bounds)
-                    e.Graphics.DrawRectangle(New Pen(Color.Black), e.Bounds)
+                    Using bBack As New SolidBrush(Me.highlightBackColor), bFore As New SolidBrush(Me.highlightForeColor), pBorder As New Pen(Color.Black)
+                        e.Graphics.FillRectangle(bBack, e.Bounds)
+                        e.Graphics.DrawString(str, Me.Font, bFore, e.Bounds)
+                        e.Graphics.DrawRectangle(pBorder, e.Bounds)
+                    End Using
 
 
                 Else
 
-                    e.Graphics.FillRectangle(New SolidBrush(Me.BackColor), e.Bounds)
-                    Dim r As Rectangle = e.Bounds
-                    ' Unselected entries are drawn with no wrapping; long lines run past the right
-                    ' edge while selected ones wrap within their bounds.
-                    r.Width = 65535
-                    e.Graphics.DrawString(str, Me.Font, New SolidBrush(Me.ForeColor), r)
-                    e.Graphics.DrawRectangle(New Pen(Color.Black), e.Bounds)
+                    Using bBack As New SolidBrush(Me.BackColor), bFore As New SolidBrush(Me.ForeColor), pBorder As New Pen(Color.Black)
+                        e.Graphics.FillRectangle(bBack, e.Bounds)
+                        Dim r As Rectangle = e.Bounds
+                        ' Unselected entries are drawn with no wrapping; long lines run past the
+                        ' right edge while selected ones wrap within their bounds.
+                        r.Width = 65535
+                        e.Graphics.DrawString(str, Me.Font, bFore, r)
+                        e.Graphics.DrawRectangle(pBorder, e.Bounds)
+                    End Using
 
                 End If
             End If
@@ -138,7 +142,8 @@ Public Class MLListBox
 
         frmTimecode.positionAllStreamsAtCurrent(iRet)
 
-        tbox.highlightSomeLine(iMonologueLine)
+        ' The overlay's paint draws the highlighted line, with a Graphics of its own.
+        tbox.Invalidate()
 
         MyBase.OnMouseDown(e)
     End Sub
@@ -206,8 +211,10 @@ Public Class MLListBox
             If bInMonologue = False Then Return
             Try
                 Dim newR As Rectangle = New Rectangle(Me.eargs.ClipRectangle.Left, CInt(((iwhich + Me.eargs.ClipRectangle.Top) + (Me.Font.Height * iwhich) - (CDbl(iwhich) / 2))), Me.eargs.ClipRectangle.Width, Me.mllb.Font.Height)
-                Me.eargs.Graphics.FillRectangle(New SolidBrush(Color.Red), newR)
-                Me.eargs.Graphics.DrawString(MyBase.Lines(iwhich), Me.mllb.Font, New SolidBrush(mllb.highlightForeColor), newR)
+                Using bLine As New SolidBrush(Color.Red), bFore As New SolidBrush(mllb.highlightForeColor)
+                    Me.eargs.Graphics.FillRectangle(bLine, newR)
+                    Me.eargs.Graphics.DrawString(MyBase.Lines(iwhich), Me.mllb.Font, bFore, newR)
+                End Using
             Catch er As System.Exception
                 Dim a = er
             End Try
@@ -229,10 +236,12 @@ Public Class MLListBox
                     End If
                 End If
 
-                e.Graphics.FillRectangle(New SolidBrush(hiliteBackColorToUse), Me.ClientRectangle)
+                Using bBack As New SolidBrush(hiliteBackColorToUse), bFore As New SolidBrush(Me.mllb.highlightForeColor), pBorder As New Pen(Color.Black)
+                    e.Graphics.FillRectangle(bBack, Me.ClientRectangle)
 
-                e.Graphics.DrawString(s, Me.mllb.Font, New SolidBrush(Me.mllb.highlightForeColor), 0, 0)
-                e.Graphics.DrawRectangle(New Pen(Color.Black), Me.ClientRectangle)
+                    e.Graphics.DrawString(s, Me.mllb.Font, bFore, 0, 0)
+                    e.Graphics.DrawRectangle(pBorder, Me.ClientRectangle)
+                End Using
 
                 ' Runs after the fill and text so the red line bar is drawn on top of them.
                 highlightSomeLine(iMonologueLine)

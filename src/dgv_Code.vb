@@ -166,6 +166,7 @@ Public Module dgv_code
     End Sub
 
     Public Sub dgvNextRow()
+        If dgv.SelectedRows.Count = 0 Then Exit Sub
         Dim iCurRow = dgv.SelectedRows(0).Index
         If iCurRow < dgv.Rows.Count - 1 Then
             iMonologueLine = 1

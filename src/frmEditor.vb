@@ -25,13 +25,13 @@ Public Class frmEditor
     Const EM_LINELENGTH As Long = &HC1
     Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hwnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As Integer, ByRef lParam As IntPtr) As Integer
     Declare Function SendMessageLong Lib "user32" Alias "SendMessageA" (ByVal hWnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Long
-    Declare Function SendMessageRectangle Lib "user32" Alias "SendMessageA" (ByVal hWnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As Integer, ByRef lParam As IntPtr) As Long
-    Declare Function SendMessagePoint Lib "user32" Alias "SendMessageA" (ByVal hWnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As Integer, ByRef lParam As IntPtr) As Long
+    Declare Function SendMessageRectangle Lib "user32" Alias "SendMessageA" (ByVal hWnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As IntPtr) As Long
+    Declare Function SendMessagePoint Lib "user32" Alias "SendMessageA" (ByVal hWnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As IntPtr) As Long
     Structure RECT
-        Dim Left As Long
-        Dim Top As Long
-        Dim Right As Long
-        Dim Bottom As Long
+        Dim Left As Integer
+        Dim Top As Integer
+        Dim Right As Integer
+        Dim Bottom As Integer
     End Structure
 
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
@@ -45,8 +45,11 @@ Public Class frmEditor
         Dim sIn As String = Me.rtbFile.Text
         Dim re As New Regex("[\n\r];\[[0-9]+\]")
         Dim sMinorFixesStage02 As String = re.Replace(sIn, "")
-        writer.Write(sMinorFixesStage02)
-        writer.Close()
+        Try
+            writer.Write(sMinorFixesStage02)
+        Finally
+            writer.Close()
+        End Try
         writer.Close()
         writer.Dispose()
         '2-12-2019
@@ -66,7 +69,7 @@ Public Class frmEditor
             If firstCharPosition > 0 Then
                 Me.rtbFile.SelectionStart = firstCharPosition - 1
                 Me.rtbFile.SelectionLength = findMe.Length
-                If (BottomLine() > Me.rtbFile.GetLineFromCharIndex(firstCharPosition)) Then
+                If (Me.rtbFile.GetLineFromCharIndex(firstCharPosition) > BottomLine()) Then
                     Me.rtbFile.ScrollToCaret()
                 End If
             Else
@@ -79,7 +82,7 @@ Public Class frmEditor
             If firstCharPosition > 0 Then
                 Me.rtbFile.SelectionStart = firstCharPosition - 1
                 Me.rtbFile.SelectionLength = findMe.Length
-                If (BottomLine() > Me.rtbFile.GetLineFromCharIndex(firstCharPosition)) Then
+                If (Me.rtbFile.GetLineFromCharIndex(firstCharPosition) > BottomLine()) Then
                     Me.rtbFile.ScrollToCaret()
                 End If
             Else
@@ -157,12 +160,13 @@ Public Class frmEditor
         On Error Resume Next
         Dim pos As Long
         Dim ptPoint As Point
-        Dim rcRich As Rectangle
+        Dim rcRich As RECT
         Dim cpBottomRight As ULong
         Dim ptrRectangle As IntPtr = IntPtr.Zero
-        ptrRectangle = Runtime.InteropServices.Marshal.AllocHGlobal(Runtime.InteropServices.Marshal.SizeOf(GetType(Rectangle)))
+        ptrRectangle = Runtime.InteropServices.Marshal.AllocHGlobal(Runtime.InteropServices.Marshal.SizeOf(GetType(RECT)))
         Runtime.InteropServices.Marshal.StructureToPtr(rcRich, ptrRectangle, False)
         cpBottomRight = CULng(SendMessageRectangle(Me.rtbFile.Handle, EM_GETRECT, 0, ptrRectangle))
+        rcRich = CType(Runtime.InteropServices.Marshal.PtrToStructure(ptrRectangle, GetType(RECT)), RECT)
 
         ptPoint.X = 1
         ptPoint.Y = rcRich.Bottom - rcRich.Top - 1

@@ -7,11 +7,11 @@ Public Class frmEventLog
     Private bFirstShowing As Boolean = True
 
     ''' <summary>
-    ''' Closing, except at the program's exit, only hides the window, so the log text is kept for the next showing; the main menu
-    ''' check is cleared to match.
+    ''' A close by the user, not at the program's exit or Windows' shutdown, only hides the window, so the log text is kept for the
+    ''' next showing; the main menu check is cleared to match.
     ''' </summary>
     Private Sub frmEventLog_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        If isGracefullyClosing Then Exit Sub
+        If isGracefullyClosing Or e.CloseReason <> CloseReason.UserClosing Then Exit Sub
         Me.Hide()
         g_frmMain.ShowLogToolStripMenuItem.Checked = False
         frmTimecode.setLogMenuState()

@@ -198,8 +198,9 @@ Partial Public Class frmPrefs
         End If
 
         bUseSsl = chkUseSsl.Checked
-        ' CInt throws on blank or non-numeric text, and the checks below are then skipped.
-        sslPort = CInt(tbSslPort.Text)
+        ' Same rule as the other ports: blank or non-numeric text gives 0, which keeps the current
+        ' SSL port.
+        If Val(tbSslPort.Text) > 0 Then sslPort = Val(tbSslPort.Text)
 
         ' The flag is cleared only on Yes, so answering No asks again on the next save. With
         ' internal running on, the server is started; with it off, the running one is stopped.

@@ -320,7 +320,9 @@ Partial Public Class frmPrefs
                 ' Each entry is drawn in its own family, so the list previews the font. A name
                 ' that is not an installed family, like the generic ones added in Load, is drawn
                 ' in a substitute face.
-                e.Graphics.DrawString(sText, New System.Drawing.Font(sText, nFont), sb, e.Bounds, varStringFormat)
+                Using itemFont As New System.Drawing.Font(sText, nFont)
+                    e.Graphics.DrawString(sText, itemFont, sb, e.Bounds, varStringFormat)
+                End Using
             End Using
 
         End If
@@ -353,7 +355,9 @@ Partial Public Class frmPrefs
             ' Draw each item in the list using its associated font.
             Using sb As New System.Drawing.SolidBrush(e.ForeColor)
                 Dim sText As String = cmbFontFamilyHybrid.Items.Item(e.Index).ToString
-                e.Graphics.DrawString(sText, New System.Drawing.Font(sText, nFont), sb, e.Bounds, varStringFormat)
+                Using itemFont As New System.Drawing.Font(sText, nFont)
+                    e.Graphics.DrawString(sText, itemFont, sb, e.Bounds, varStringFormat)
+                End Using
             End Using
 
         End If
@@ -386,7 +390,9 @@ Partial Public Class frmPrefs
             ' Draw each item in the list using its associated font.
             Using sb As New System.Drawing.SolidBrush(e.ForeColor)
                 Dim sText As String = cmbFontFamilyProjector.Items.Item(e.Index).ToString
-                e.Graphics.DrawString(sText, New System.Drawing.Font(sText, nFont), sb, e.Bounds, varStringFormat)
+                Using itemFont As New System.Drawing.Font(sText, nFont)
+                    e.Graphics.DrawString(sText, itemFont, sb, e.Bounds, varStringFormat)
+                End Using
             End Using
 
         End If
@@ -672,7 +678,7 @@ Partial Public Class frmPrefs
             Dim newDir As String = ""
             newDir = FolderBrowserPrivateDir.SelectedPath
             If Not newDir = "\" And newDir.EndsWith("\") Then
-                newDir = newDir.Substring(1, newDir.Length - 1)
+                newDir = newDir.Substring(0, newDir.Length - 1)
             End If
             ' For a folder on D: this builds "d:\windows". Any chosen path containing that text,
             ' such as "D:\Windows\Temp", is refused and the box keeps its previous value.

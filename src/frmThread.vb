@@ -484,7 +484,7 @@ Public Class frmThread
             sEncoded = PublicVars.etoiMagicChars(sEncoded)
 
             ' Block-roll bursts that are not continuations start with a break.
-            If (Me.local_captionStyle = CCSTYLETYPE.BLOCKROLL) And (sEncoded <> "<blank>") And Not l_burst.isContinuation Then
+            If (Me.local_captionStyle = CCSTYLETYPE.BLOCKROLL) And (l_burst.burstHtml.Trim <> "<blank>") And Not l_burst.isContinuation Then
                 sEncoded = "<br />" + sEncoded
             End If
             ' Percent signs go out as "%25"; HtmlEncode leaves that sequence as it is.
@@ -952,7 +952,7 @@ Public Class frmThread
 
         cs = DateAndTime.Timer
         tmp1 = Int(cs * 1000) Mod 1000
-        tmp2 = (tmp1 * 30) / 1000
+        tmp2 = Int((tmp1 * 30) / 1000)
         tmp1 = Int(cs)
         tmp3 = Int(tmp1 / 60)
         tmp1 = tmp1 Mod 60
@@ -1399,29 +1399,30 @@ Public Class frmThread
     End Sub
 
     ''' <summary>
-    ''' This event can arrive off the UI thread, so control changes go through BeginInvoke when
-    ''' InvokeRequired.
+    ''' This event can arrive off the UI thread, so control and timer changes go through
+    ''' BeginInvoke when InvokeRequired.
     ''' </summary>
     Private Sub tcpOut_OnDisconnect() Handles tcpOut.OnDisconnect
         tcpOut.AttachThread()
         bConnectedOut = False
-        doStatus("Disconnected")
         If InvokeRequired Then
             BeginInvoke(Sub()
+                            doStatus("Disconnected")
                             btnConnect.Text = "Connect"
                             ledConnected.FillColor = Color.Red
-
+                            If bAutoReconnect Then timerAutoReconnectOut.Enabled = True
                         End Sub)
         Else
+            doStatus("Disconnected")
             btnConnect.Text = "Connect"
             Try
                 ledConnected.FillColor = Color.Red
             Catch ex As Exception
 
             End Try
-        End If
-        If bAutoReconnect Then
-            timerAutoReconnectOut.Enabled = True
+            If bAutoReconnect Then
+                timerAutoReconnectOut.Enabled = True
+            End If
         End If
     End Sub
     ''' <summary>
@@ -1741,14 +1742,15 @@ Public Class frmThread
     End Sub
 
     Private Sub timerInQueue_Tick(sender As Object, e As EventArgs) Handles timerInQueue.Tick
-        ' The timer is off while draining, so a slow drain cannot overlap the next tick. rtbLog is
-        ' cleared once it passes 5000 characters.
+        ' The timer is off while draining, so a slow drain cannot overlap the next tick. Each entry
+        ' is appended to rtbLog, which is cleared once it passes 5000 characters.
         timerInQueue.Enabled = False
         Dim sn As String = ""
         sn = inQ.deQ()
         While sn <> ""
             Try
                 If rtbLog.Text.Length > 5000 Then rtbLog.Clear()
+                rtbLog.AppendText(sn)
             Catch ex As Exception
 
             End Try

@@ -23,7 +23,7 @@ Partial Public Class frmTimecode
         dgv_code.dgvScrollSelectedToSpot(1)
         'Yes there are a lot of crazy ways the datagrid can be set
         'but for now just set the focus here.
-        myBursts.m_iCurBurst = PublicVars.dgv.CurrentRow.Index + 1
+        If PublicVars.dgv.CurrentRow IsNot Nothing Then myBursts.m_iCurBurst = PublicVars.dgv.CurrentRow.Index + 1
 
     End Sub
 

@@ -41,18 +41,26 @@ Partial Public Class frmTimecode
         'COLOR MONOLOGUE BG
         If bSelected Then
             If Not bInMonologue Then
-                e.Graphics.FillRectangle(IIf(bSelected, New SolidBrush(e.CellStyle.SelectionBackColor), New SolidBrush(e.CellStyle.BackColor)), e.CellBounds.X, e.CellBounds.Y, e.CellBounds.Width, e.CellBounds.Height)
+                Using bgBrush As New SolidBrush(IIf(bSelected, e.CellStyle.SelectionBackColor, e.CellStyle.BackColor))
+                    e.Graphics.FillRectangle(bgBrush, e.CellBounds.X, e.CellBounds.Y, e.CellBounds.Width, e.CellBounds.Height)
+                End Using
             Else
-                e.Graphics.FillRectangle(New SolidBrush(e.CellStyle.SelectionBackColor), e.CellBounds.X, e.CellBounds.Y, e.CellBounds.Width, e.CellBounds.Height)
+                Using bgBrush As New SolidBrush(e.CellStyle.SelectionBackColor)
+                    e.Graphics.FillRectangle(bgBrush, e.CellBounds.X, e.CellBounds.Y, e.CellBounds.Width, e.CellBounds.Height)
+                End Using
                 ' The red band starts iMonologueLine guide-font lines below the cell top. With a
                 ' 15 px font height and iMonologueLine 2, it starts 30 px down and is 17 px tall:
                 ' height + 1, then + 1 more in the fill.
                 Dim iLineY As Integer = e.CellBounds.Y + (guideFont.GetHeight * iMonologueLine)
                 Dim iLineH As Integer = guideFont.GetHeight + 1
-                e.Graphics.FillRectangle(New SolidBrush(Color.Red), e.CellBounds.X, iLineY, e.CellBounds.Width, iLineH + 1)
+                Using lineBrush As New SolidBrush(Color.Red)
+                    e.Graphics.FillRectangle(lineBrush, e.CellBounds.X, iLineY, e.CellBounds.Width, iLineH + 1)
+                End Using
             End If
         Else
-            e.Graphics.FillRectangle(New SolidBrush(e.CellStyle.BackColor), e.CellBounds.X, e.CellBounds.Y, e.CellBounds.Width, e.CellBounds.Height)
+            Using bgBrush As New SolidBrush(e.CellStyle.BackColor)
+                e.Graphics.FillRectangle(bgBrush, e.CellBounds.X, e.CellBounds.Y, e.CellBounds.Width, e.CellBounds.Height)
+            End Using
         End If
 
         ' draw cell contents
@@ -71,6 +79,8 @@ Partial Public Class frmTimecode
         e.Graphics.DrawLine(myPen, e.CellBounds.Left, e.CellBounds.Bottom - 1, e.CellBounds.Right - 1, e.CellBounds.Bottom - 1)
         'I'll paint custom right line border to delineate all cells
         e.Graphics.DrawLine(myPen, e.CellBounds.Right - 1, e.CellBounds.Top, e.CellBounds.Right - 1, e.CellBounds.Bottom)
+        myPen.Dispose()
+        myBrush.Dispose()
 
         ' Marking the event handled stops the grid's default painting, which would otherwise draw
         ' its own background, text and borders over this.
@@ -125,8 +135,8 @@ Partial Public Class frmTimecode
         rtbCurrentText.BackColor = g_bgcolor
         rtbCurrentText.ForeColor = g_fgcolor
         ' Script text uses HTML-style breaks, which are turned into line breaks here; &nbsp; is
-        ' removed outright, not replaced with a space.
-        rtbCurrentText.Text = s.Replace("<br>", vbNewLine).Replace("<br/>", vbNewLine).Replace("<br />", vbNewLine).Replace("&nbsp;", "").Replace(vbLf, vbNewLine)
+        ' removed outright, not replaced with a space. Every line break ends as one CR LF.
+        rtbCurrentText.Text = s.Replace("<br>", vbNewLine).Replace("<br/>", vbNewLine).Replace("<br />", vbNewLine).Replace("&nbsp;", "").Replace(vbCrLf, vbLf).Replace(vbLf, vbNewLine)
     End Sub
 
     '-----------------------
@@ -261,9 +271,9 @@ Partial Public Class frmTimecode
         g_sFilePath = Replace(g_sFilePath, Chr(34), "", 1, -1, CompareMethod.Text) ' Chr(34) = double quotes
 
         ' if no file type extension present, add ".tds"
-        iAt = InStrRev(g_sFilePath, ".", -1, CompareMethod.Text)
-        ' Example: "C:\shows\act1" becomes "C:\shows\act1.tds".
-        If iAt = 0 Then g_sFilePath = g_sFilePath & ".tds"
+        ' Example: "C:\shows\act1" becomes "C:\shows\act1.tds"; so does "C:\shows.v2\act1", whose
+        ' only dot is in a folder's name.
+        If System.IO.Path.GetExtension(g_sFilePath) = "" Then g_sFilePath = g_sFilePath & ".tds"
 
         '  load full filename to g_sFile
         '    load all but filename on to g_sPath

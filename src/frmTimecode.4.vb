@@ -53,7 +53,7 @@ Partial Public Class frmTimecode
                             + IIf(PublicVars.bUseSsl, " --sslPort=" + PublicVars.sslPort.ToString _
                                                         + IIf(Not PublicVars.certDir = "default", " --certDir=" + PublicVars.certDir, ""), "") _
                             + " --defaultRoute=" + PublicVars.defaultRoute _
-                            + " --specialDir=" + IIf(PublicVars.privateDir = "default", defSpecialDir, """" + PublicVars.privateDir + """")
+                            + " --specialDir=" + IIf(PublicVars.privateDir = "default", """" + defSpecialDir + """", """" + PublicVars.privateDir + """")
             ' The cd must already have run, because the script name is relative to nodePath.
             PublicVars.cmdShellTextServer.Write(cmd)
 
@@ -348,7 +348,7 @@ Partial Public Class frmTimecode
         Dim tmNow As Single = DateAndTime.Timer
         Dim sTimeNow As String
         Dim hh, mm, ss, ff
-        ff = (Int(tmNow * 1000) Mod 1000) * 30 / 1000
+        ff = Int((Int(tmNow * 1000) Mod 1000) * 30 / 1000)
         hh = Int(tmNow) 'Seconds from midnight
         mm = Int(hh / 60) 'Minutes from midnight
         ss = Int(mm / 60) 'Hours from midnight
@@ -420,13 +420,14 @@ Partial Public Class frmTimecode
         ' cancelled.
         op = New StreamWriter(sFileName, False, System.Text.Encoding.UTF8)
         s = "<fileset>" & vbNewLine
-        s = s & "<main>" & myFiles.mainFile & "</main>" & vbNewLine
+        ' The paths are escaped as XML text, so "&" or "<" in a path still reads back.
+        s = s & "<main>" & Security.SecurityElement.Escape(myFiles.mainFile) & "</main>" & vbNewLine
 
         s = s & "<streams>" & vbNewLine
         Dim i As Integer
         ' streamFiles is a Collection, so it is indexed from 1.
         For i = 1 To myFiles.streamFiles.Count
-            s += "<stream>" + myFiles.streamFiles.Item(i) + "</stream>" + vbNewLine
+            s += "<stream>" + Security.SecurityElement.Escape(myFiles.streamFiles.Item(i)) + "</stream>" + vbNewLine
         Next i
         s = s & "</streams>" & vbNewLine
         s = s & "</fileset>" & vbNewLine

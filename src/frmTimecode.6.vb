@@ -78,7 +78,7 @@ Partial Public Class frmTimecode
     End Sub
 
     Public Sub readOffsetFile()
-        Dim sr As StreamReader
+        Dim sr As StreamReader = Nothing
         Dim sRecord As String
         Dim sKey As String, sValue As String
 
@@ -117,6 +117,7 @@ Partial Public Class frmTimecode
             ' Close file
             sr.Close()
         Catch hell As Exception
+            If sr IsNot Nothing Then sr.Close()
             MsgBox("readOffsetFile: Error reading file")
         End Try
 
@@ -512,6 +513,7 @@ Partial Public Class frmTimecode
             Try
                 openInBrowser("file://" & Application.StartupPath & "\Help\index.html")
             Catch ex As Exception
+                doStatus("Help could not be opened: " & ex.Message)
             End Try
         Else
             doStatus("Help file not found!")
@@ -553,7 +555,8 @@ Partial Public Class frmTimecode
 
             ibursts = myBursts.Count - 1
 
-            For i = dgv.CurrentRow.Index To ibursts
+            ' With no current row (nothing loaded) the search starts at row 0.
+            For i = If(dgv.CurrentRow Is Nothing, 0, dgv.CurrentRow.Index) To ibursts
                 ' Rows are 0-based, but getComments is indexed from 1.
                 sThis = LCase(dgv.Rows(i).Cells(0).Value) + " " + myBursts.getComments(i + 1)
 

@@ -83,9 +83,9 @@ Partial Public Class frmTimecode
         soffsetWord = ""
         s = New showFormClass("", f, OUTPUT_DEVICE_TYPE.CAPTION_STREAMER, sAvid, slangName, stype, ssource, soffsetWord, False, nodeTcpHost, nodeTcpPort, Me)
         iStreamCount += 1
-        ' iStreamCount was just incremented, so this passes the zero-based position of the new
+        ' iStreamCount was just incremented, so this passes the one-based position of the new
         ' stream.
-        Dim pointWhere As Point = calculateStreamWindowLocation(iStreamCount - 1)
+        Dim pointWhere As Point = calculateStreamWindowLocation(iStreamCount)
         s.location = pointWhere
         ' Each stream runs on its own thread. IsBackground keeps it from holding the process open
         ' on exit. The apartment state must be set before Start, or .NET throws.
@@ -113,7 +113,7 @@ Partial Public Class frmTimecode
         soffsetWord = ""
         s = New showFormClass("", f, OUTPUT_DEVICE_TYPE.CAPTION_STREAMER, sAvid, slangName, stype, ssource, soffsetWord, False, nodeTcpHost, nodeTcpPort, Me)
         iStreamCount += 1
-        Dim pointWhere As Point = calculateStreamWindowLocation(iStreamCount - 1)
+        Dim pointWhere As Point = calculateStreamWindowLocation(iStreamCount)
         s.location = pointWhere
         backgroundThread = New Thread(AddressOf s.funcStart)
         s.theThread = backgroundThread
@@ -216,7 +216,7 @@ Partial Public Class frmTimecode
         End If
         s = New showFormClass(sFile, f, OUTPUT_DEVICE_TYPE.CAPTION_STREAMER, sAvid, slangName, stype, ssource, soffset, False, nodeTcpHost, nodeTcpPort, Me)
         iStreamCount += 1
-        Dim pointWhere As Point = calculateStreamWindowLocation(iStreamCount - 1)
+        Dim pointWhere As Point = calculateStreamWindowLocation(iStreamCount)
         s.location = pointWhere
         backgroundThread = New Thread(AddressOf s.funcStart)
         s.theThread = backgroundThread
@@ -523,7 +523,7 @@ Partial Public Class frmTimecode
                     laidx = preshowIndexStart - 1
                 End If
             Else
-                If laidx >= dgv.Rows.Count() Then
+                If laidx >= dgv.Rows.Count() - 1 Then
                     laidx = dgv.Rows.Count() - 1
                 Else
                     laidx += 1
@@ -553,7 +553,7 @@ Partial Public Class frmTimecode
                         laidx = preshowIndexStart - 1
                     End If
                 Else
-                    If laidx >= dgv.Rows.Count() Then
+                    If laidx >= dgv.Rows.Count() - 1 Then
                         laidx = dgv.Rows.Count() - 1
                     Else
                         laidx += 1
@@ -622,6 +622,7 @@ update_dgv:
             'check to see if we have data loaded.
             If dgv.Rows.Count = 0 Then
                 MessageBox.Show("No captions to cycle through", "No Caption for PreShow Mode")
+                bDemoMode = False
                 Exit Sub
             End If
             ' Without #PreShowStart and #PreShowEnd markers, the loop covers the whole file once
@@ -629,7 +630,10 @@ update_dgv:
             If preshowIndexStart < 1 Or preshowIndexEnd < 1 Then
                 msg = "#PreShowStart and #PreShowEnd are not set for this file. Click OK to continue with the entire file (Demo Mode)..."
                 Dim res As DialogResult = MessageBox.Show(msg, "Preshow Not Set", MessageBoxButtons.OKCancel)
-                If res <> vbOK Then Exit Sub
+                If res <> vbOK Then
+                    bDemoMode = False
+                    Exit Sub
+                End If
                 preshowIndexStart = 1
                 preshowIndexEnd = someDgv.Rows.Count
             End If

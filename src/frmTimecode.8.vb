@@ -617,9 +617,9 @@ Public Class showFormClass
         Dim tSng As Single
         Dim HH, HHFf, MM, SS, FF
         tSng = Microsoft.VisualBasic.Timer
-        ' The millisecond part is scaled to a 0..30 frame count. Example: Timer = 3723.5 gives 500
-        ' ms, so FF = 15, and the result is "01:02:03:15".
-        FF = (Int(tSng * 1000) Mod 1000) * 30 / 1000
+        ' The millisecond part is scaled to a whole frame count, 0..29. Example: Timer = 3723.5
+        ' gives 500 ms, so FF = 15, and the result is "01:02:03:15".
+        FF = Int((Int(tSng * 1000) Mod 1000) * 30 / 1000)
         HH = Int(tSng)
         MM = Int(HH / 60)
         HH = HH Mod 60

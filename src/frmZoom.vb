@@ -236,8 +236,13 @@ Public Class frmZoom
     End Sub
 
     ''' <summary>
-    ''' The sequence number is read when the post is built. It is advanced whether the post succeeds
-    ''' or fails, so a failed caption still uses up a number.
+    ''' One client serves every post.
+    ''' </summary>
+    Private Shared ReadOnly client As New Net.Http.HttpClient
+
+    ''' <summary>
+    ''' The sequence number is taken, and advanced, when the post is built, so a caption sent while
+    ''' another is on its way gets the next one. A failed caption still uses up a number.
     ''' </summary>
     Private Async Function zoomPostCaptionAsync(ByVal sval) As Threading.Tasks.Task
         Dim theString As String = CType(sval.replace(vbCrLf, vbLf), String)
@@ -247,22 +252,21 @@ Public Class frmZoom
         ' The token must already carry a query string, because the language and sequence are
         ' appended with "&".
         Dim thePath As String = sZoomToken & "&lang=en-US&seq=" & theNextSeqNum.ToString
-        Dim client As New Net.Http.HttpClient
+        theNextSeqNum += 1
+        Me.tbNextSeqNum.Text = Me.theNextSeqNum.ToString
 
         ' After the await, execution resumes on the UI thread, so the controls below can be set
-        ' directly.
-        Dim response As Net.Http.HttpResponseMessage = Await client.PostAsync(thePath, cont)
-
+        ' directly. A post that cannot reach the server fails here, and is shown as any other error.
         Try
-            response.EnsureSuccessStatusCode()
-            rtbResponse.Text = Await response.Content.ReadAsStringAsync
-            tbLastSent.Text = sval
+            Using response As Net.Http.HttpResponseMessage = Await client.PostAsync(thePath, cont)
+                response.EnsureSuccessStatusCode()
+                rtbResponse.Text = Await response.Content.ReadAsStringAsync
+                tbLastSent.Text = sval
+            End Using
 
         Catch ex As Exception
             rtbResponse.Text = "Error detected:" & vbCrLf & ex.Message
         End Try
-        theNextSeqNum += 1
-        Me.tbNextSeqNum.Text = Me.theNextSeqNum.ToString
 
     End Function
 End Class

@@ -162,6 +162,11 @@ Public Class AppTests
         Assert.False(logForm().Visible)
         Assert.Contains("Hi you", logForm().rtbLog.Text)
         Assert.Equal("Show Log", frm.ShowLogToolStripMenuItem.Text)
+
+        ' Windows shutting down is not held up by it.
+        Dim shutdown As New FormClosingEventArgs(CloseReason.WindowsShutDown, False)
+        callPrivate(logForm(), "frmEventLog_FormClosing", logForm(), shutdown)
+        Assert.False(shutdown.Cancel)
     End Sub
 
     ''' <summary>

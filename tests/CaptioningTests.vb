@@ -84,17 +84,31 @@ Public Class CaptioningTests
         PublicVars.dgv.CurrentCell = PublicVars.dgv.Rows(2).Cells(0)
         callPrivate(frm, "dgv_MouseUp", frm.someDgv, New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0))
         Assert.Equal(3, frm.myBursts.m_iCurBurst)
+        ' A click on an empty grid changes nothing.
+        dgv_code.dgvClear()
+        callPrivate(frm, "dgv_MouseUp", frm.someDgv, New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0))
+        Assert.Equal(3, frm.myBursts.m_iCurBurst)
+    End Sub
+
+    ''' <summary>Ctrl+F, answered with sFind.</summary>
+    Private Sub findInScript(ByVal sFind As String)
+        answerDialogs(DialogResult.OK, Sub() pressKey(frm, Keys.F Or Keys.Control),
+            Sub(f) answerOnce(f, Sub()
+                                     allControls(f).OfType(Of TextBox)().First().Text = sFind
+                                     CType(f.AcceptButton, Button).PerformClick()
+                                 End Sub))
     End Sub
 
     <Fact>
     Public Sub FindAndFindAgainSearchTextAndCommentsAndHoverShowsTheComment()
+        ' With nothing loaded there is nothing to find.
+        frm.myBursts = New BurstCollection
+        dgv_code.dgvClear()
+        findInScript("dog")
+        Assert.Equal("[dog] not found", frm.sbStatus.Text)
         Assert.True(openAnswered(writeTemp("find.txt", SCRIPT)))
         ' Ctrl+F asks for the text; the search starts at the current row.
-        answerDialogs(DialogResult.OK, Sub() pressKey(frm, Keys.F Or Keys.Control),
-            Sub(f) answerOnce(f, Sub()
-                                     allControls(f).OfType(Of TextBox)().First().Text = "COMMENT"
-                                     CType(f.AcceptButton, Button).PerformClick()
-                                 End Sub))
+        findInScript("COMMENT")
         Assert.Equal(0, row())
         Assert.True(pressKey(frm, Keys.G Or Keys.Control))
         Assert.Equal(2, row())
@@ -124,6 +138,15 @@ Public Class CaptioningTests
         Assert.False(frm.TimerDemo.Enabled)
         Assert.False(PublicVars.bDemoMode)
         Assert.Equal(3, row()) ' the row after the Pre-Show
+
+        ' Without the markers Pre-Show asks first; Cancel leaves it off, and Send goes on as before.
+        Assert.True(openAnswered(writeTemp("nopreshow.txt", "Hi you" & vbLf & vbLf & "Big dog" & vbLf)))
+        Assert.Equal({"#PreShowStart and #PreShowEnd are not set for this file. Click OK to continue with the entire file (Demo Mode)..."},
+                     answerDialogs(DialogResult.Cancel, Sub() pressKey(frm, Keys.P Or Keys.Control)))
+        Assert.False(PublicVars.bDemoMode)
+        frm.doSendCurrentCaption()
+        Assert.Equal("Hi you", frm.rtbCurrentText.Text)
+        Assert.Equal(1, row())
     End Sub
 
     <Fact>

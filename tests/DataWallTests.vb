@@ -50,7 +50,7 @@ Public Class DataWallTests
     End Function
 
     Private ReadOnly sErase As String = PublicVars.fromReadable(DataWall.DW_DIM_BURST) &
-        row(1, Space(32)) & row(2, Space(32)) & row(3, Space(32)) & row(4, Space(32)) & Chr(1) & " " & Chr(127) & " " & Chr(1)
+        row(1, Space(32)) & row(2, Space(32)) & row(3, Space(32)) & row(4, Space(32)) & row(5, Space(32)) & Chr(1) & " " & Chr(127) & " " & Chr(1)
 
     <Fact>
     Public Sub StartOpensThePortAndShowsTheBarker()

@@ -15,7 +15,15 @@ Public Class PrefsTests
         p.tbNodeTcpPort.Text = "7224"
         p.chkRWC.Checked = True
         p.cmbBaud.SelectedItem = "38400"
-        ' The changed port asks whether to restart the text server: No.
+        ' Apply with a blank SSL port keeps the one set. The changed port asks whether to restart
+        ' the text server: No.
+        Dim iSsl As Integer = PublicVars.sslPort
+        p.tbSslPort.Text = ""
+        Assert.Equal({"One or more Server parameter has changed. Kill and restart Text Server?"},
+                     answerDialogs(DialogResult.No, Sub() p.btnApply.PerformClick()))
+        Assert.Equal(iSsl, PublicVars.sslPort)
+        p.tbSslPort.Text = iSsl.ToString()
+        ' OK asks again: No.
         Assert.Equal({"One or more Server parameter has changed. Kill and restart Text Server?"},
                      answerDialogs(DialogResult.No, Sub() p.btnOK.PerformClick()))
         Assert.False(p.Visible)

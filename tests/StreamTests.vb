@@ -65,6 +65,10 @@ Public Class StreamTests
         ' Moving the selection repositions the stream's own script.
         frm.prevItem()
         Assert.Equal(2, burstOf(stream(0)))
+
+        ' What the server answers shows in the stream's log.
+        server.Answer("caption stored")
+        Assert.True(pumpUntil(Function() CStr(stream(0).Invoke(Function() stream(0).rtbLog.Text)).Contains("caption stored")))
     End Sub
 
     ''' <summary>The stream's current burst (1-based).</summary>
@@ -279,6 +283,16 @@ Friend Class WireServer
     Public Function Captions() As List(Of String)
         Return RegularExpressions.Regex.Matches(Text(), "<line (?![^>]*serverCommand)[^>]*>.*?</line>").Cast(Of RegularExpressions.Match).Select(Function(m) m.Value).ToList()
     End Function
+
+    ''' <summary>Writes s to every connection.</summary>
+    Public Sub Answer(ByVal s As String)
+        Dim b As Byte() = Encoding.UTF8.GetBytes(s)
+        SyncLock texts
+            For Each c As TcpClient In clients
+                c.GetStream().Write(b, 0, b.Length)
+            Next
+        End SyncLock
+    End Sub
 
     ''' <summary>Closes every connection from the server's side.</summary>
     Public Sub DropAll()

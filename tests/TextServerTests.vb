@@ -72,7 +72,19 @@ Public Class TextServerTests
 
     <Fact>
     Public Sub StartNodeJsLeavesBothProgramsListeningAndStopNodeJsNone()
-        startTextServer()
+        ' The text server's folder for its own files (in the user's application data by default)
+        ' reaches it as one argument, a space in the path and all.
+        Dim sConfig As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+        Dim sData As String = Path.Combine(Path.GetTempPath(), "app data")
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", sData)
+        PublicVars.privateDir = "default"
+        Try
+            startTextServer()
+        Finally
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", sConfig)
+        End Try
+        Dim args As String() = Process.GetProcessesByName("node").Select(Function(p) File.ReadAllText("/proc/" & p.Id & "/cmdline").Split(ChrW(0))).First(Function(a) a(1) = "textServer")
+        Assert.Contains("--specialDir=" & sData & "\" & PublicVars.appDataDir, args)
         Assert.Equal(2, nodes())
         mainForm().stopNodeJs()
         Assert.Equal(0, nodes())
@@ -92,6 +104,21 @@ Public Class TextServerTests
     <Fact>
     Public Sub CaptionOfAStreamShowsOnThePagesTheMenuOpens()
         Dim frm As frmTimecode = mainForm()
+        ' The menu opens each page in the browser (BROWSER, which xdg-open starts), with the
+        ' main window shown: the projector page then brings "CC Theater" back to the front.
+        ' (Its Load, the start-up that mainForm stands for, is left out.) It is shown before the
+        ' stream window's thread runs: Mono's X11 driver can hang showing a window while another
+        ' thread takes its events.
+        RemoveHandler frm.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), frm, "frmTimecode_Load"), EventHandler)
+        frm.Show()
+        Try
+            showPages(frm)
+        Finally
+            frm.Hide()
+        End Try
+    End Sub
+
+    Private Sub showPages(ByVal frm As frmTimecode)
         startTextServer()
         SocketTools.SocketWrench.AcceptForTests = True
         Assert.True(loadScript(writeTemp("pages" & Guid.NewGuid().ToString("N") & ".txt", "#config language=en # type=caption" & vbLf & vbLf & "Hi you" & vbLf)))
@@ -101,20 +128,11 @@ Public Class TextServerTests
         frm.doSendCurrentCaption()
         Dim sProjector As String = "/projector.html?channel=show,caption,en"
         Assert.True(pumpUntil(Function() page(sProjector).Contains(">Hi you</div>")), page(sProjector))
-        ' The menu opens each page in the browser (BROWSER, which xdg-open starts), with the
-        ' main window shown: the projector page then brings "CC Theater" back to the front.
-        ' (Its Load, the start-up that mainForm stands for, is left out.)
         Dim sLog As String = recordBrowser()
-        RemoveHandler frm.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), frm, "frmTimecode_Load"), EventHandler)
-        frm.Show()
-        Try
-            frm.OpenMobilePageToolStripMenuItem.PerformClick()
-            frm.OpenHybridPageToolStripMenuItem.PerformClick()
-            frm.OpenProjectorPageToolStripMenuItem.PerformClick()
-            Assert.True(pumpUntil(Function() File.ReadAllLines(sLog).Length = 3, 5000))
-        Finally
-            frm.Hide()
-        End Try
+        frm.OpenMobilePageToolStripMenuItem.PerformClick()
+        frm.OpenHybridPageToolStripMenuItem.PerformClick()
+        frm.OpenProjectorPageToolStripMenuItem.PerformClick()
+        Assert.True(pumpUntil(Function() File.ReadAllLines(sLog).Length = 3, 5000))
         Dim sWeb As String = "http://localhost:" & WEB
         ' (The three browsers run side by side, so their lines come in any order.)
         Assert.Equal({sWeb & "/hybrid", sWeb & "/mobile", sWeb & sProjector}, File.ReadAllLines(sLog).OrderBy(Function(x) x, StringComparer.Ordinal))

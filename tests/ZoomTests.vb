@@ -44,6 +44,11 @@ Public Class ZoomTests
         Assert.StartsWith("zoomcc: listening", standIn.StandardOutput.ReadLine())
     End Sub
 
+    ''' <summary>The captions the stand-in has kept, in the order of their numbers.</summary>
+    Private Function captions() As String()
+        Return New WebClient().DownloadString(sToken).Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).OrderBy(Function(x) x, StringComparer.Ordinal).ToArray()
+    End Function
+
     ''' <summary>Zoom Mode checked, as the operator clicks it; returns the Zoom window.</summary>
     Private Function openZoom() As frmZoom
         ' An error in the window's Load ends the whole program under Mono.
@@ -70,15 +75,17 @@ Public Class ZoomTests
         Assert.Equal("1", z.tbNextSeqNum.Text)
 
         dgv_code.dgvSetSelection(0)
-        For i As Integer = 2 To 4
-            frm.doSendCurrentCaption()
-            Dim sNext As String = CStr(i)
-            Assert.True(pumpUntil(Function() z.tbNextSeqNum.Text = sNext, 5000), "no reply to send " & (i - 1))
-        Next
+        ' The second caption goes before the first has its reply; each has a number of its own.
+        frm.doSendCurrentCaption()
+        frm.doSendCurrentCaption()
+        Assert.Equal("3", z.tbNextSeqNum.Text)
+        Assert.True(pumpUntil(Function() captions().Length = 2, 5000), "no reply to sends 1 and 2")
+        frm.doSendCurrentCaption()
+        Assert.True(pumpUntil(Function() z.rtbResponse.Text.StartsWith("caption 3"), 5000), "no reply to send 3")
         ' Garbled by demo mode: the licence is in force.
-        Assert.Equal("1" & vbTab & "en-US" & vbTab & """Hewwo dewe.""" & vbLf &
-                     "2" & vbTab & "en-US" & vbTab & """Weawwy""" & vbLf &
-                     "3" & vbTab & "en-US" & vbTab & """Hi you""" & vbLf, New WebClient().DownloadString(sToken))
+        Assert.Equal({"1" & vbTab & "en-US" & vbTab & """Hewwo dewe.""",
+                      "2" & vbTab & "en-US" & vbTab & """Weawwy""",
+                      "3" & vbTab & "en-US" & vbTab & """Hi you"""}, captions())
         Assert.Equal("Hi you", z.tbLastSent.Text)
         Assert.Equal("caption 3 accepted (6 bytes)" & vbLf, z.rtbResponse.Text)
         z.btnFetchSeqNum.PerformClick()
@@ -95,11 +102,11 @@ Public Class ZoomTests
         z.tbToken.Text = sToken
         dgv_code.dgvSetSelection(0)
         frm.doSendCurrentCaption()
-        Assert.True(pumpUntil(Function() z.tbNextSeqNum.Text = "2", 5000))
+        Assert.True(pumpUntil(Function() captions().Length = 1, 5000))
         frm.doSendCurrentCaption()
-        Assert.True(pumpUntil(Function() z.tbNextSeqNum.Text = "3", 5000))
-        Assert.Equal("1" & vbTab & "en-US" & vbTab & """Hewwo dewe.""" & vbLf &
-                     "2" & vbTab & "en-US" & vbTab & """Hi you""" & vbLf, New WebClient().DownloadString(sToken))
+        Assert.True(pumpUntil(Function() captions().Length = 2, 5000))
+        Assert.Equal({"1" & vbTab & "en-US" & vbTab & """Hewwo dewe.""",
+                      "2" & vbTab & "en-US" & vbTab & """Hi you"""}, captions())
     End Sub
 
     <Fact>
@@ -108,6 +115,18 @@ Public Class ZoomTests
         z.tbToken.Text = "not a token"
         Assert.Equal("!!! Please enter a valid caption token in the token field !!!", z.lblStatus.Text)
         Assert.Equal("-1", z.tbNextSeqNum.Text)
+    End Sub
+
+    ''' <summary>A caption that cannot reach the server shows the error, and uses up its number.</summary>
+    <Fact>
+    Public Sub ACaptionThatCannotBePostedShowsTheError()
+        Assert.True(loadScript(writeTemp("zoomerr.txt", "Hi you" & vbLf)))
+        Dim z As frmZoom = openZoom()
+        z.tbToken.Text = "http://127.0.0.1:" & (PORT - 1) & "/closedcaption?id=x" ' nothing listens there
+        dgv_code.dgvSetSelection(0)
+        mainForm().doSendCurrentCaption()
+        Assert.True(pumpUntil(Function() z.rtbResponse.Text.StartsWith("Error detected:"), 5000), z.rtbResponse.Text)
+        Assert.Equal("0", z.tbNextSeqNum.Text)
     End Sub
 
     ''' <summary>
