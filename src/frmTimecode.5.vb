@@ -972,7 +972,7 @@ Partial Public Class frmTimecode
             ' Basic implementation here, just break the lines and transmit them
 
             ' doLoadFile has already stripped the italic and style items (htmlStripItalics), which
-            ' also unescaped the text, so it is split as it is and not parsed as markup again
+            ' also unescaped the text, so it is split as it is and not parsed as markup again.
             rgCaptions = Split(inBurst, "<br />", , CompareMethod.Text)
 
             'reset the data memory in the line21ToDataWall class instance so it can be reused to accumulate the next translation
