@@ -942,10 +942,12 @@ Partial Public Class frmTimecode
 
             convertAndDecode = decodeRawBurst(PublicVars.g_sPendingDataDW)
 
-        ElseIf PublicVars.g_inputFileType = PublicVars.fileType.TDS_TEST_CAPTIONS Then
+        ElseIf PublicVars.g_inputFileType = PublicVars.fileType.TDS_TEST_CAPTIONS Or PublicVars.g_inputFileType = PublicVars.fileType.TT Then
 
             '-------- Version using the html caption with <br /> breaks to separate the rows decoder
-            ' Basic implementation here, just break the lines and transmit them
+            ' Basic implementation here, just break the lines and transmit them. A Timed Text
+            ' caption comes here already stripped of its italic and style items by doLoadFile
+            ' (htmlStripItalics), which also unescaped its text, so it is not parsed as markup again.
 
             rgCaptions = Split(inBurst, "<br />", , CompareMethod.Text)
 
@@ -957,31 +959,6 @@ Partial Public Class frmTimecode
                 caption = rgCaptions(i)
 
                 ' Rows are numbered from 1 in the decoder memory.
-                Line21ToDataWall.copyStringToMem(Line21ToDataWall.DM, i + 1, caption)
-            Next
-
-            ' put the translated dw frames from the line21todatawall object DM (a dataMemory object) to a command character string
-            PublicVars.g_sPendingDataDW = Line21ToDataWall.itoiDW(Line21ToDataWall.DM)
-
-            ' standard decode procedure for the dataWall Glyph Codes (now represented as byte strings)
-            convertAndDecode = decodeRawBurst(PublicVars.g_sPendingDataDW)
-
-        ElseIf PublicVars.g_inputFileType = PublicVars.fileType.TT Then
-
-            '-------- Version using the html caption with <BR /> breaks to separate the rows decoder
-            ' Basic implementation here, just break the lines and transmit them
-
-            ' doLoadFile has already stripped the italic and style items (htmlStripItalics), which
-            ' also unescaped the text, so it is split as it is and not parsed as markup again.
-            rgCaptions = Split(inBurst, "<br />", , CompareMethod.Text)
-
-            'reset the data memory in the line21ToDataWall class instance so it can be reused to accumulate the next translation
-            Line21ToDataWall.initDecoder()
-
-            For i = 0 To UBound(rgCaptions)
-                'read rows and fill up DM data object in line21todatawall class instance
-                caption = rgCaptions(i)
-
                 Line21ToDataWall.copyStringToMem(Line21ToDataWall.DM, i + 1, caption)
             Next
 
