@@ -42,14 +42,12 @@ Public Class qdq
         Return m_sQ
     End Function
     Sub enQ(ByVal sIn As String)
-        Dim s As String
         Dim i As Integer
         m_bEnqBusy = True
-        s = sIn
-        For i = 1 To s.Length
+        For i = 1 To sIn.Length
             ' Mid assignment overwrites one character in place, so the buffer stays bufferSize
             ' long; head wraps from bufferSize back to 1.
-            Mid(m_sQ, m_head, 1) = Mid(s, i, 1)
+            Mid(m_sQ, m_head, 1) = Mid(sIn, i, 1)
             If m_head < m_bufferSize Then
                 m_head += 1
             Else
@@ -60,7 +58,6 @@ Public Class qdq
     End Sub
     Function deQ() As String
         Dim iNextDelimiter As Integer
-        Dim tailAtStart As Integer = m_tail
         ' Equal positions mean nothing unread.
         If m_tail = m_head Then Return ""
         If m_tail < m_head Then
