@@ -146,8 +146,7 @@ Module DataWall
         Dim col As Integer
         If PublicVars.bReverse Then
             s = revString(theText)
-            Dim textLen As Integer = Len(theText)
-            col = DEVICEWIDTH - textLen - c + 2
+            col = DEVICEWIDTH - Len(theText) - c + 2
         Else
             s = theText
             col = c
