@@ -339,8 +339,8 @@ Module Line21ToDataWall
                                         r = 1 : c = 1
                                         L21Decode = 1
                                     Case 45 ' cr
-                                        ' 3 is StyleRoll. Carriage return acts only in roll-up.
-                                        If iStyle = 3 Then
+                                        ' Carriage return acts only in roll-up.
+                                        If iStyle = StyleRoll Then
                                             ' The row is captured before r moves to 15.
                                             o = L21Mem(DM).row(r)
                                             c = 1
@@ -424,7 +424,7 @@ Module Line21ToDataWall
                                         L21Decode = 1
                                     Case 45 ' cr
 
-                                        If iStyle = 3 Then
+                                        If iStyle = StyleRoll Then
                                             o = L21Mem(DM).row(r)
                                             c = 1
                                             r = 15
@@ -555,10 +555,10 @@ Module Line21ToDataWall
                                     Case 32 To 47
                                     Case 64 To 95
                                         iCurDecRow = 11
-                                        ' A row change adds a line break only in pop-on style (1),
+                                        ' A row change adds a line break only in pop-on style,
                                         ' and only when the row differs from the last one that
                                         ' produced a break.
-                                        If iCurDecRow <> iOldDecRow And iStyle = 1 Then
+                                        If iCurDecRow <> iOldDecRow And iStyle = StylePop Then
                                             o = "<br>" & vbNL
                                             iOldDecRow = iCurDecRow
                                         End If
@@ -574,13 +574,13 @@ Module Line21ToDataWall
                                         o = Mid(useChars, Asc(ctrlB2) - 47, 1)
                                     Case 64 To 95
                                         iCurDecRow = 1
-                                        If iCurDecRow <> iOldDecRow And iStyle = 1 Then
+                                        If iCurDecRow <> iOldDecRow And iStyle = StylePop Then
                                             o = "<br>" & vbNL
                                             iOldDecRow = iCurDecRow
                                         End If
                                     Case 96 To 127
                                         iCurDecRow = 2
-                                        If iCurDecRow <> iOldDecRow And iStyle = 1 Then
+                                        If iCurDecRow <> iOldDecRow And iStyle = StylePop Then
                                             o = "<br>" & vbNL
                                             iOldDecRow = iCurDecRow
                                         End If
@@ -593,13 +593,13 @@ Module Line21ToDataWall
                                         o = "?"
                                     Case 64 To 95
                                         iCurDecRow = 3
-                                        If iCurDecRow <> iOldDecRow And iStyle = 1 Then
+                                        If iCurDecRow <> iOldDecRow And iStyle = StylePop Then
                                             o = "<br>" & vbNL
                                             iOldDecRow = iCurDecRow
                                         End If
                                     Case 96 To 127
                                         iCurDecRow = 4
-                                        If iCurDecRow <> iOldDecRow And iStyle = 1 Then
+                                        If iCurDecRow <> iOldDecRow And iStyle = StylePop Then
                                             o = "<br>" & vbNL
                                             iOldDecRow = iCurDecRow
                                         End If
@@ -611,14 +611,14 @@ Module Line21ToDataWall
                                     Case 64 To 95
                                         iCurDecRow = 12
 
-                                        If iCurDecRow <> iOldDecRow And iStyle = 1 Then
+                                        If iCurDecRow <> iOldDecRow And iStyle = StylePop Then
                                             o = "<br>" & vbNL
                                             iOldDecRow = iCurDecRow
                                         End If
                                     Case 96 To 127
                                         iCurDecRow = 13
 
-                                        If iCurDecRow <> iOldDecRow And iStyle = 1 Then
+                                        If iCurDecRow <> iOldDecRow And iStyle = StylePop Then
                                             o = "<br>" & vbNL
                                             iOldDecRow = iCurDecRow
                                         End If
@@ -646,14 +646,14 @@ Module Line21ToDataWall
 
                                     Case 64 To 95
                                         iCurDecRow = 14
-                                        If iCurDecRow <> iOldDecRow And iStyle = 1 Then
+                                        If iCurDecRow <> iOldDecRow And iStyle = StylePop Then
                                             o = "<br>" & vbNL
                                             iOldDecRow = iCurDecRow
                                         End If
 
                                     Case 96 To 127
                                         iCurDecRow = 15
-                                        If iCurDecRow <> iOldDecRow And iStyle = 1 Then
+                                        If iCurDecRow <> iOldDecRow And iStyle = StylePop Then
                                             o = "<br>" & vbNL
                                             iOldDecRow = iCurDecRow
                                         End If
@@ -679,14 +679,14 @@ Module Line21ToDataWall
                                         o = "<br><br>" : L21ToDW = True
                                     Case 64 To 95
                                         iCurDecRow = 5
-                                        If iCurDecRow <> iOldDecRow And iStyle = 1 Then
+                                        If iCurDecRow <> iOldDecRow And iStyle = StylePop Then
                                             o = "<br>" & vbNL
                                             iOldDecRow = iCurDecRow
                                         End If
 
                                     Case 96 To 127
                                         iCurDecRow = 6
-                                        If iCurDecRow <> iOldDecRow And iStyle = 1 Then
+                                        If iCurDecRow <> iOldDecRow And iStyle = StylePop Then
                                             o = "<br>" & vbNL
                                             iOldDecRow = iCurDecRow
                                         End If
@@ -696,7 +696,7 @@ Module Line21ToDataWall
                                     Case 64 To 95
 
                                         iCurDecRow = 7
-                                        If iCurDecRow <> iOldDecRow And iStyle = 1 Then
+                                        If iCurDecRow <> iOldDecRow And iStyle = StylePop Then
                                             o = "<br>" & vbNL
                                             iOldDecRow = iCurDecRow
                                         End If
@@ -704,7 +704,7 @@ Module Line21ToDataWall
                                     Case 96 To 127
 
                                         iCurDecRow = 8
-                                        If iCurDecRow <> iOldDecRow And iStyle = 1 Then
+                                        If iCurDecRow <> iOldDecRow And iStyle = StylePop Then
                                             o = "<br>" & vbNL
                                             iOldDecRow = iCurDecRow
                                         End If
@@ -718,7 +718,7 @@ Module Line21ToDataWall
                                     Case 64 To 95
                                         iCurDecRow = 9
 
-                                        If iCurDecRow <> iOldDecRow And iStyle = 1 Then
+                                        If iCurDecRow <> iOldDecRow And iStyle = StylePop Then
                                             o = "<br>" & vbNL
                                             iOldDecRow = iCurDecRow
                                         End If
@@ -726,7 +726,7 @@ Module Line21ToDataWall
 
                                         iCurDecRow = 10
 
-                                        If iCurDecRow <> iOldDecRow And iStyle = 1 Then
+                                        If iCurDecRow <> iOldDecRow And iStyle = StylePop Then
                                             o = "<br>" & vbNL
                                             iOldDecRow = iCurDecRow
                                         End If
