@@ -170,7 +170,7 @@ Module Line21ToDataWall
 
                     ' The column stops at 32. Further characters keep overwriting the last column
                     ' instead of running past the row.
-                    c = IIf(c < 32, c + 1, c)
+                    c = IIf(c < maxCols, c + 1, c)
                     If curMem = NM Then bNonDisplayedData = True
 
                 Else ' In Control Byte
@@ -201,7 +201,7 @@ Module Line21ToDataWall
                                         o = " "
                                         Mid(L21Mem(curMem).row(r), c, 1) = o
                                         L21Mem(curMem).theresData(r) = True
-                                        c = IIf(c < 32, c + 1, c)
+                                        c = IIf(c < maxCols, c + 1, c)
 
                                     Case 48 To 63
                                         ' Example: second byte 48 gives character 1 of useChars
@@ -209,7 +209,7 @@ Module Line21ToDataWall
                                         o = Mid(useChars, Asc(ctrlB2) - 47, 1)
                                         Mid(L21Mem(curMem).row(r), c, 1) = o
                                         L21Mem(curMem).theresData(r) = True
-                                        c = IIf(c < 32, c + 1, c)
+                                        c = IIf(c < maxCols, c + 1, c)
 
                                     Case 64 To 79
                                         r = 1 : c = 1 : o = " "
@@ -237,7 +237,7 @@ Module Line21ToDataWall
                                         If c > 1 Then c = c - 1
                                         Mid(L21Mem(curMem).row(r), c, 1) = o
                                         L21Mem(curMem).theresData(r) = True
-                                        c = IIf(c < 32, c + 1, c)
+                                        c = IIf(c < maxCols, c + 1, c)
 
                                     Case 64 To 79
                                         r = 3 : c = 1 : o = " "
@@ -257,7 +257,7 @@ Module Line21ToDataWall
                                         If c > 1 Then c = c - 1
                                         Mid(L21Mem(curMem).row(r), c, 1) = o
                                         L21Mem(curMem).theresData(r) = True
-                                        c = IIf(c < 32, c + 1, c)
+                                        c = IIf(c < maxCols, c + 1, c)
 
                                     Case 64 To 79
                                         r = 12 : c = 1 : o = " "
