@@ -99,10 +99,8 @@ Module Line21ToDataWall
         Dim o As String
         Dim rowFlags As Integer
         rowFlags = -1
-        Dim whichField As Integer
-        whichField = iL21Chn
 
-        Select Case whichField
+        Select Case iL21Chn
             Case CC1
             Case CC2
             Case CC3
