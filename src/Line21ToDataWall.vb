@@ -97,8 +97,8 @@ Module Line21ToDataWall
         Dim extB1 As String
         Dim extB2 As String
         Dim o As String
-        Dim rowFlags As Integer
-        rowFlags = -1
+        Dim iPairChannel As Integer
+        iPairChannel = -1
 
         Select Case iL21Chn
             Case CC1
@@ -276,8 +276,8 @@ Module Line21ToDataWall
                                 '  have a way to check both channels
                                 If Asc(ctrlB1) = &H14 Then
                                     If Asc(ctrlB2) >= maxCols And Asc(ctrlB2) <= 47 Then
-                                        rowFlags = CC1
-                                        If iL21Chn <> rowFlags Then
+                                        iPairChannel = CC1
+                                        If iL21Chn <> iPairChannel Then
                                             bOnChannel = False
                                             o = ""
                                             Exit Select
@@ -286,8 +286,8 @@ Module Line21ToDataWall
                                     End If
                                 ElseIf Asc(ctrlB1) = &H1C Then
                                     If Asc(ctrlB2) >= maxCols And Asc(ctrlB2) <= 47 Then
-                                        rowFlags = CC2
-                                        If iL21Chn <> rowFlags Then
+                                        iPairChannel = CC2
+                                        If iL21Chn <> iPairChannel Then
                                             bOnChannel = False
                                             o = ""
                                             Exit Select
@@ -370,8 +370,8 @@ Module Line21ToDataWall
                             Case &H15, &H1D
                                 If Asc(ctrlB1) = &H15 Then
                                     If Asc(ctrlB2) >= maxCols And Asc(ctrlB2) <= 47 Then
-                                        rowFlags = CC1
-                                        If iL21Chn <> rowFlags Then
+                                        iPairChannel = CC1
+                                        If iL21Chn <> iPairChannel Then
                                             bOnChannel = False
                                             o = ""
                                             Exit Select
@@ -380,8 +380,8 @@ Module Line21ToDataWall
                                     End If
                                 ElseIf Asc(ctrlB1) = &H1D Then
                                     If Asc(ctrlB2) >= maxCols And Asc(ctrlB2) <= 47 Then
-                                        rowFlags = CC2
-                                        If iL21Chn <> rowFlags Then
+                                        iPairChannel = CC2
+                                        If iL21Chn <> iPairChannel Then
                                             bOnChannel = False
                                             o = ""
                                             Exit Select
