@@ -882,7 +882,7 @@ Public Class BurstCollection
 
                 ' Everything after "#adtext=" becomes the text, including any later "#" words. The
                 ' Contains test matches case exactly.
-                sAdtext = Mid(ent, InStr(ent, "#adtext=", CompareMethod.Text) + CInt("#adtext=".Length))
+                sAdtext = Mid(ent, InStr(ent, "#adtext=", CompareMethod.Text) + "#adtext=".Length)
             Else
                 If (Mid(ent.Trim(), 1, 1) = "#") Then           'p.s. forget about semicolons forever - dont want to get fancy and forget
                     Dim sSample As String = ""
