@@ -293,7 +293,6 @@ Public Class BurstCollection
                             ElseIf LCase(sLhs) = LCase("RawStm") Then
                                 g_inputFileType = fileType.TDS_RWC_RAW
                             ElseIf LCase(sLhs) = LCase("MoPix21TestCaptions") Then
-                                Dim sTemp As String = LCase(RTrim(LTrim(Mid(ent, 21))))
                                 If LCase(sRhs) = "yes" Then
                                     g_inputFileType = fileType.TDS_TEST_CAPTIONS
                                 End If
@@ -302,7 +301,6 @@ Public Class BurstCollection
                                 ' case.
                                 m_iFPS = CInt(Val(sRhs))
                             ElseIf LCase(sLhs) = LCase("SyncNeeded") Then
-                                Dim sTemp As String = LCase(RTrim(LTrim(Mid(ent, 12))))     '  SyncNeeded=yes/no
                                 ' Any value other than "no" turns the flag on.
                                 If LCase(sRhs) = "no" Then
                                     g_bSyncNeeded = False
@@ -312,14 +310,12 @@ Public Class BurstCollection
                             ElseIf LCase(sLhs) = LCase("L21F1Stm") Then
                                 g_inputFileType = fileType.TDS_LINE_21
                             ElseIf LCase(sLhs) = LCase("L21F1APD") Then
-                                Dim sTemp As String = LCase(RTrim(LTrim(Mid(ent, 11))))
                                 If LCase(sRhs) = "no" Then
                                     g_bAutoPairDoubling = False
                                 Else
                                     g_bAutoPairDoubling = True
                                 End If
                             ElseIf LCase(sRhs) = LCase("SyncNeeded=") Then
-                                Dim sTemp As String = LCase(RTrim(LTrim(Mid(ent, 13))))
                                 If LCase(sRhs) = "no" Then
                                     g_inputFileType = fileType.TDS_TEST_CAPTIONS    'currently legal, not new
                                 End If
