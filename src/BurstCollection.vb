@@ -1596,32 +1596,32 @@ Process:        ' no more "$" elements to deal with.. even empty lines and blank
     Private Sub SubtractTC(ByRef d As String, ByVal s1 As String, ByVal s2 As String)
         ' d = s1 - s2
         ' take FrameNumber differences
-        Dim i As Integer = GetFmTC(s1, 10) - GetFmTC(s2, 10)
+        Dim i As Integer = GetFmTC(s1, FRM) - GetFmTC(s2, FRM)
         Dim h As Integer = 0
 
         If i < 0 Then
             h = h + 1
             i = i + g_nFileFPS      'g_iFPS=30;
         End If
-        PutToTC(d, 10, i)
+        PutToTC(d, FRM, i)
 
-        i = GetFmTC(s1, 7) - GetFmTC(s2, 7) - h
+        i = GetFmTC(s1, SEC) - GetFmTC(s2, SEC) - h
         h = 0
         If i < 0 Then
             h = h + 1
             i = i + 60
         End If
-        PutToTC(d, 7, i)
+        PutToTC(d, SEC, i)
 
-        i = GetFmTC(s1, 4) - GetFmTC(s2, 4) - h
+        i = GetFmTC(s1, MNS) - GetFmTC(s2, MNS) - h
         h = 0
         If i < 0 Then
             h = h + 1
             i = i + 60
         End If
-        PutToTC(d, 4, i)
+        PutToTC(d, MNS, i)
 
-        i = GetFmTC(s1, 1) - GetFmTC(s2, 1) - h
+        i = GetFmTC(s1, HRS) - GetFmTC(s2, HRS) - h
         h = 0
         If i < 0 Then
             ' A negative hour wraps by 24 instead of failing. Example: 00:00:01:00 - 24:00:00:00
@@ -1629,7 +1629,7 @@ Process:        ' no more "$" elements to deal with.. even empty lines and blank
             i = i + 24
             'hours can't go negative
         End If
-        PutToTC(d, 1, i)
+        PutToTC(d, HRS, i)
 
     End Sub
 
@@ -1640,38 +1640,38 @@ Process:        ' no more "$" elements to deal with.. even empty lines and blank
     Private Sub AddTC(ByRef s As String, ByVal s1 As String, ByVal s2 As String)
         ' s = s1 + s2
         ' take FrameNumber sums
-        Dim i As Integer = GetFmTC(s1, 10) + GetFmTC(s2, 10)
+        Dim i As Integer = GetFmTC(s1, FRM) + GetFmTC(s2, FRM)
         Dim h As Integer = 0
 
         If i >= g_nFileFPS Then
             h = h + 1
             i = i - g_nFileFPS  ' g_iFPS=30
         End If
-        PutToTC(s, 10, i)
+        PutToTC(s, FRM, i)
 
-        i = GetFmTC(s1, 7) + GetFmTC(s2, 7) + h
+        i = GetFmTC(s1, SEC) + GetFmTC(s2, SEC) + h
         h = 0
         If i > 59 Then
             h = h + 1
             i = i - 60
         End If
-        PutToTC(s, 7, i)
+        PutToTC(s, SEC, i)
 
-        i = GetFmTC(s1, 4) + GetFmTC(s2, 4) + h
+        i = GetFmTC(s1, MNS) + GetFmTC(s2, MNS) + h
         h = 0
         If i > 59 Then
             h = h + 1
             i = i - 60
         End If
-        PutToTC(s, 4, i)
+        PutToTC(s, MNS, i)
 
-        i = GetFmTC(s1, 1) + GetFmTC(s2, 1) + h
+        i = GetFmTC(s1, HRS) + GetFmTC(s2, HRS) + h
         h = 0
         If i > 23 Then
             i = i - 24
             'hours wrap around past midnight
         End If
-        PutToTC(s, 1, i)
+        PutToTC(s, HRS, i)
 
     End Sub
 
@@ -1705,10 +1705,10 @@ Process:        ' no more "$" elements to deal with.. even empty lines and blank
     Private Function TCToFrames(ByVal s As String) As Long
         ' converts a fine TimeCode string into Frames (absolute time)
         TCToFrames = 0
-        TCToFrames = TCToFrames + GetFmTC(s, 10)
-        TCToFrames = TCToFrames + GetFmTC(s, 7) * g_nFileFPS
-        TCToFrames = TCToFrames + GetFmTC(s, 4) * g_nFileFPS * 60
-        TCToFrames = TCToFrames + GetFmTC(s, 1) * g_nFileFPS * 3600
+        TCToFrames = TCToFrames + GetFmTC(s, FRM)
+        TCToFrames = TCToFrames + GetFmTC(s, SEC) * g_nFileFPS
+        TCToFrames = TCToFrames + GetFmTC(s, MNS) * g_nFileFPS * 60
+        TCToFrames = TCToFrames + GetFmTC(s, HRS) * g_nFileFPS * 3600
 
     End Function
 
