@@ -44,9 +44,9 @@ Public Class frmEditor
         Dim writer As New StreamWriter(g_sGuideScriptFilePath, False, System.Text.Encoding.UTF8)
         Dim sIn As String = Me.rtbFile.Text
         Dim re As New Regex("[\n\r];\[[0-9]+\]")
-        Dim sMinorFixesStage02 As String = re.Replace(sIn, "")
+        Dim sWithoutMarkers As String = re.Replace(sIn, "")
         Try
-            writer.Write(sMinorFixesStage02)
+            writer.Write(sWithoutMarkers)
         Finally
             writer.Close()
         End Try
