@@ -110,7 +110,6 @@ Public Class frmEditor
         ' A block is text after a blank line; its first token gets a marker line above it. Text
         ' before the first blank line gets none.
         Dim ree As New System.Text.RegularExpressions.Regex("[\n\r]\s*[\n\r]([a-zA-Z0-9#;<>&]+)")
-        Dim m As String = ree.Match(sIn).Value
         Dim sOut As String = ree.Replace(sIn, AddressOf myMatchEvalForSynthetic)
         Me.rtbFile.Text = sOut
 
@@ -124,7 +123,6 @@ Public Class frmEditor
         sIn = re.Replace(sIn, "")
         mecount = 1
         Dim ree As New System.Text.RegularExpressions.Regex("[\n\r]\s*[\n\r]([a-zA-Z0-9#;<&]+)")
-        Dim m As String = ree.Match(sIn).Value
         Dim sOut As String = ree.Replace(sIn, AddressOf myMatchEvalForRenumbering)
         Me.rtbFile.Text = sOut
     End Sub
