@@ -1777,7 +1777,7 @@ Public Module PublicVars
     Dim retStr As String = salign
     ' Only POPON (1) uses the pop defaults. NONE, ROLLUP, PAINTON and BLOCKROLL all take the roll
     ' defaults.
-    If theccstyle = 1 Then
+    If theccstyle = CCSTYLETYPE.POPON Then
       ' CCSTYLE_POPON
       If salign = "default" Then
         retStr = textAlignPopDefault
@@ -1797,7 +1797,7 @@ Public Module PublicVars
     Dim retStr As String = salign
     ' As with text alignment, only POPON (1) selects the pop default, and every other style gets
     ' the roll default.
-    If theccstyle = 1 Then
+    If theccstyle = CCSTYLETYPE.POPON Then
       ' CCSTYLE_POPON
       If salign = "default" Then
         retStr = blockAlignPopDefault
