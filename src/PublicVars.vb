@@ -1576,8 +1576,8 @@ Public Module PublicVars
               ' Do Nothing
 
             Else
-              Dim k As String = keyval(0).ToString.Trim
-              v = keyval(1).ToString.Trim
+              Dim k As String = keyval(0).Trim
+              v = keyval(1).Trim
 
               Select Case k.ToLower
                 Case "language"
