@@ -287,7 +287,7 @@ Public Module PublicVars
   Public bAutoArrangeWindows As Boolean = False
   Public bShowTooltipGuideTrack As Boolean = True
   Public iMusicSub As String = "♫"
-  Public sMusicSub As String = "♫"c.ToString
+  Public sMusicSub As String = "♫"
 #End Region
 
 
