@@ -287,7 +287,7 @@ Public Module PublicVars
   Public bAutoArrangeWindows As Boolean = False
   Public bShowTooltipGuideTrack As Boolean = True
   Public iMusicSub As String = "♫"
-  Public sMusicSub As String = "♫"c.ToString
+  Public sMusicSub As String = "♫"
 #End Region
 
 
@@ -1576,8 +1576,8 @@ Public Module PublicVars
               ' Do Nothing
 
             Else
-              Dim k As String = keyval(0).ToString.Trim
-              v = keyval(1).ToString.Trim
+              Dim k As String = keyval(0).Trim
+              v = keyval(1).Trim
 
               Select Case k.ToLower
                 Case "language"
@@ -1777,7 +1777,7 @@ Public Module PublicVars
     Dim retStr As String = salign
     ' Only POPON (1) uses the pop defaults. NONE, ROLLUP, PAINTON and BLOCKROLL all take the roll
     ' defaults.
-    If theccstyle = 1 Then
+    If theccstyle = CCSTYLETYPE.POPON Then
       ' CCSTYLE_POPON
       If salign = "default" Then
         retStr = textAlignPopDefault
@@ -1797,7 +1797,7 @@ Public Module PublicVars
     Dim retStr As String = salign
     ' As with text alignment, only POPON (1) selects the pop default, and every other style gets
     ' the roll default.
-    If theccstyle = 1 Then
+    If theccstyle = CCSTYLETYPE.POPON Then
       ' CCSTYLE_POPON
       If salign = "default" Then
         retStr = blockAlignPopDefault
