@@ -27,8 +27,7 @@ Public Class frmThread
     Private local_channelADpreshowTrigger = ""
 
     ''' <summary>
-    ''' Values run from 0 to 4. sendMonologueLine and setupCurNextChrome test for 2, which is
-    ''' ROLLUP.
+    ''' Values run from 0 to 4. sendMonologueLine and setupCurNextChrome test for ROLLUP.
     ''' </summary>
     Private Enum CCSTYLETYPE
         NONE
@@ -193,12 +192,12 @@ Public Class frmThread
                 g_sTimeNowEffective = g_sTimeNow
                 l_time = g_sTimeNowEffective
 
-                ' At the end of the script with repeat on, the offset is recomputed (only for time
-                ' source 1 with a file path). The next normal step then seeks again, so playback
-                ' resumes from the burst matching the clock.
+                ' At the end of the script with repeat on, the offset is recomputed (only for the
+                ' system time source with a file path). The next normal step then seeks again, so
+                ' playback resumes from the burst matching the clock.
                 If (myBursts.Count() > 0) And (myBursts.m_iCurBurst = myBursts.Count()) AndAlso PublicVars.bRepeat Then
                     ' need to recompute offset if loop back
-                    If PublicVars.g_iTimeSource = 1 Then
+                    If PublicVars.g_iTimeSource = PublicVars.TIME_SOURCE_SYSTEM Then
                         If Len(PublicVars.g_sFilePath) > 0 Then
                             computeOffset()
                         End If
@@ -293,14 +292,15 @@ Public Class frmThread
         timerClearMessage.Enabled = True
     End Sub
     ''' <summary>
-    ''' For time source 1 the offset is (first burst time − 2 s) − now. Example: a first burst at
-    ''' 01:00:10:00 with now at 00:59:00:00 gives 01:00:08:00 − 00:59:00:00 = "00:01:08:00". If now
-    ''' is later, the result wraps through 24 hours. Other time sources leave g_sOffset untouched.
+    ''' For TIME_SOURCE_SYSTEM the offset is (first burst time − 2 s) − now. Example: a first
+    ''' burst at 01:00:10:00 with now at 00:59:00:00 gives 01:00:08:00 − 00:59:00:00 =
+    ''' "00:01:08:00". If now is later, the result wraps through 24 hours. Other time sources leave
+    ''' g_sOffset untouched.
     ''' </summary>
     Public Sub computeOffset()
 
 
-        If PublicVars.g_iTimeSource = 1 Then
+        If PublicVars.g_iTimeSource = PublicVars.TIME_SOURCE_SYSTEM Then
             Dim sFirstTime As String = "00:00:00:00"
             g_sOffset = "00:00:00:00"
             SubtractTC(sFirstTime, Me.myBursts.FirstTime, "00:00:02:00")
@@ -827,9 +827,9 @@ Public Class frmThread
 
                     Catch ex As Exception
                     End Try
-                    ' Style value 2 is CCSTYLETYPE.ROLLUP. In that case the preview shows just the
-                    ' sent line; otherwise it shows the whole burst.
-                    If CType(myBursts.Bursts.Item(iBurstNum), Burst).captionStyle = 2 Then
+                    ' For a ROLLUP burst the preview shows just the sent line; otherwise it shows
+                    ' the whole burst.
+                    If CType(myBursts.Bursts.Item(iBurstNum), Burst).captionStyle = CCSTYLETYPE.ROLLUP Then
 
                         sEncoded = CStr(CType(myBursts.Bursts.Item(iBurstNum), Burst).clines.Item(iLineNum))
                         Me.rtbCurrentText.Text = sEncoded
@@ -848,7 +848,7 @@ Public Class frmThread
     End Sub
     ''' <summary>
     ''' Fills the "Next" preview for the item after (iburst, iline). iburst is a 1-based index into
-    ''' Bursts, and an iline of 0 means the burst is just starting. Roll-up bursts (style 2) preview
+    ''' Bursts, and an iline of 0 means the burst is just starting. Roll-up bursts preview
     ''' line by line, and others as a whole. After the last line it moves to the next burst; on the
     ''' last burst it keeps showing that burst.
     ''' </summary>
@@ -864,7 +864,7 @@ Public Class frmThread
         ' 
         If curLine = 0 Then 'new burst
             nextBurst = curBurst
-            If CType(myBursts.Bursts.Item(nextBurst), Burst).captionStyle = 2 Then
+            If CType(myBursts.Bursts.Item(nextBurst), Burst).captionStyle = CCSTYLETYPE.ROLLUP Then
                 nextLine = 1
                 sTrans = CStr(CType(myBursts.Bursts.Item(nextBurst), Burst).clines.Item(nextLine))
                 Me.rtbNextBurst.Text = sTrans
@@ -889,7 +889,7 @@ Public Class frmThread
                     nextBurst = curBurst
                 End If
 
-                If CType(myBursts.Bursts.Item(nextBurst), Burst).captionStyle = 2 Then
+                If CType(myBursts.Bursts.Item(nextBurst), Burst).captionStyle = CCSTYLETYPE.ROLLUP Then
                     nextLine = 1
 
                     sTrans = CStr(CType(myBursts.Bursts.Item(nextBurst), Burst).clines.Item(nextLine))
@@ -1565,33 +1565,33 @@ Public Class frmThread
         Dim nBorrow As Integer
 
         nMax = g_nFileFPS
-        nDif = GetFmTC(s1, 10) - GetFmTC(s2, 10)
+        nDif = GetFmTC(s1, FRM) - GetFmTC(s2, FRM)
         nBorrow = 0
         If nDif < 0 Then
             nBorrow = nBorrow + 1
             nDif = nDif + nMax
         End If
-        PutToTC(d, 10, nDif)
-        nDif = GetFmTC(s1, 7) - GetFmTC(s2, 7) - nBorrow
+        PutToTC(d, FRM, nDif)
+        nDif = GetFmTC(s1, SEC) - GetFmTC(s2, SEC) - nBorrow
         nBorrow = 0
         If nDif < 0 Then
             nBorrow = nBorrow + 1
             nDif = nDif + 60
         End If
-        PutToTC(d, 7, nDif)
-        nDif = GetFmTC(s1, 4) - GetFmTC(s2, 4) - nBorrow
+        PutToTC(d, SEC, nDif)
+        nDif = GetFmTC(s1, MNS) - GetFmTC(s2, MNS) - nBorrow
         nBorrow = 0
         If nDif < 0 Then
             nBorrow = nBorrow + 1
             nDif = nDif + 60
         End If
-        PutToTC(d, 4, nDif)
-        nDif = GetFmTC(s1, 1) - GetFmTC(s2, 1) - nBorrow
+        PutToTC(d, MNS, nDif)
+        nDif = GetFmTC(s1, HRS) - GetFmTC(s2, HRS) - nBorrow
         nBorrow = 0   ' nobody is goint to ask about the next numher after 23
         If nDif < 0 Then
             nDif = nDif + 24
         End If
-        PutToTC(d, 1, nDif)
+        PutToTC(d, HRS, nDif)
     End Sub
     ''' <summary>
     ''' Adds the two times field by field with a carry into the next field. Example at 30 fps:
@@ -1606,33 +1606,33 @@ Public Class frmThread
         Dim nBorrow As Integer
 
         nMax = g_nFileFPS
-        nDif = GetFmTC(s1, 10) + GetFmTC(s2, 10)
+        nDif = GetFmTC(s1, FRM) + GetFmTC(s2, FRM)
         nBorrow = 0
         If nDif >= nMax Then
             nBorrow = nBorrow + 1
             nDif = nDif - nMax
         End If
-        PutToTC(s, 10, nDif)
-        nDif = GetFmTC(s1, 7) + GetFmTC(s2, 7) + nBorrow
+        PutToTC(s, FRM, nDif)
+        nDif = GetFmTC(s1, SEC) + GetFmTC(s2, SEC) + nBorrow
         nBorrow = 0
         If nDif > 59 Then
             nBorrow = nBorrow + 1
             nDif = nDif - 60
         End If
-        PutToTC(s, 7, nDif)
-        nDif = GetFmTC(s1, 4) + GetFmTC(s2, 4) + nBorrow
+        PutToTC(s, SEC, nDif)
+        nDif = GetFmTC(s1, MNS) + GetFmTC(s2, MNS) + nBorrow
         nBorrow = 0
         If nDif > 59 Then
             nBorrow = nBorrow + 1
             nDif = nDif - 60
         End If
-        PutToTC(s, 4, nDif)
-        nDif = GetFmTC(s1, 1) + GetFmTC(s2, 1) + nBorrow
+        PutToTC(s, MNS, nDif)
+        nDif = GetFmTC(s1, HRS) + GetFmTC(s2, HRS) + nBorrow
         nBorrow = 0
         If nDif > 23 Then
             nDif = nDif - 24
         End If
-        PutToTC(s, 1, nDif)
+        PutToTC(s, HRS, nDif)
     End Sub
 
     ''' <summary>
@@ -1662,7 +1662,7 @@ Public Class frmThread
     ''' </summary>
     Private Function TCToFrames(ByVal s As String) As Long
         Dim l As Long
-        l = 0 + GetFmTC(s, 10) + GetFmTC(s, 7) * g_nFileFPS + GetFmTC(s, 4) * g_nFileFPS * 60 + GetFmTC(s, 1) * g_nFileFPS * 3600
+        l = 0 + GetFmTC(s, FRM) + GetFmTC(s, SEC) * g_nFileFPS + GetFmTC(s, MNS) * g_nFileFPS * 60 + GetFmTC(s, HRS) * g_nFileFPS * 3600
         TCToFrames = l
 
     End Function
