@@ -210,11 +210,11 @@ Partial Public Class frmPrefs
         cmbADalertColor.SelectedItem = Color.FromName(g_sAdAlertColor)
 
         ' A value other than 0, 1 or 2 leaves all three buttons unchecked.
-        If i_ExitDisplayTask = 0 Then
+        If i_ExitDisplayTask = EXITDISPTASK_NOP Then
             rbExitDispNOP.Checked = True
-        ElseIf i_ExitDisplayTask = 1 Then
+        ElseIf i_ExitDisplayTask = EXITDISPTASK_STB Then
             rbExitDispSTB.Checked = True
-        ElseIf i_ExitDisplayTask = 2 Then
+        ElseIf i_ExitDisplayTask = EXITDISPTASK_CLS Then
             rbExitDispCLS.Checked = True
         End If
 

@@ -88,7 +88,7 @@ Partial Public Class frmPrefs
         ' The radio handlers also fire when a button is unchecked, so the value they leave depends
         ' on event order. Recomputing here makes the saved value follow the checked button: NOP 0,
         ' STB 1, CLS 2, and 0 when none is checked.
-        i_ExitDisplayTask = IIf(rbExitDispNOP.Checked, 0, IIf(rbExitDispSTB.Checked, 1, IIf(rbExitDispCLS.Checked, 2, 0)))
+        i_ExitDisplayTask = IIf(rbExitDispNOP.Checked, EXITDISPTASK_NOP, IIf(rbExitDispSTB.Checked, EXITDISPTASK_STB, IIf(rbExitDispCLS.Checked, EXITDISPTASK_CLS, EXITDISPTASK_NOP)))
         bRwcAvailable = chkRWC.Checked
         copySerialSettings()
         bObfuscate = IIf(chkObfuscate.Checked, True, False) 'need to set this globally so format() routine still works after cancel edit
@@ -242,15 +242,15 @@ Partial Public Class frmPrefs
     ''' Runs on both check and uncheck; saveValues recomputes the final value.
     ''' </summary>
     Private Sub rbExitDispCLS_CheckedChanged(sender As Object, e As EventArgs) Handles rbExitDispCLS.CheckedChanged
-        i_ExitDisplayTask = 2
+        i_ExitDisplayTask = EXITDISPTASK_CLS
     End Sub
 
     Private Sub rbExitDispNOP_CheckedChanged(sender As Object, e As EventArgs) Handles rbExitDispNOP.CheckedChanged
-        i_ExitDisplayTask = 0
+        i_ExitDisplayTask = EXITDISPTASK_NOP
     End Sub
 
     Private Sub rbExitDispSTB_CheckedChanged(sender As Object, e As EventArgs) Handles rbExitDispSTB.CheckedChanged
-        i_ExitDisplayTask = 1
+        i_ExitDisplayTask = EXITDISPTASK_STB
     End Sub
 
     ' clear the current display
