@@ -184,7 +184,7 @@ Partial Public Class frmPrefs
         Dim i32TcpPort As Long
         i32TcpPort = Val(tbNodeTcpPort.Text)
         If i32TcpPort > 0 Then
-            nodeTcpPort = Val(i32TcpPort)
+            nodeTcpPort = i32TcpPort
         End If
 
         If tbNodeTextServerHost.Text.Trim = "" Then Me.tbNodeTextServerHost.Text = My.Settings.PropertyValues("TextServerTcp").Property.DefaultValue
@@ -194,7 +194,7 @@ Partial Public Class frmPrefs
         Dim i32TextServerPort As Long
         i32TextServerPort = Val(tbNodeTextServerPort.Text)
         If i32TextServerPort > 0 Then
-            nodeTextServerPort = Val(i32TextServerPort)
+            nodeTextServerPort = i32TextServerPort
         End If
 
         bUseSsl = chkUseSsl.Checked
