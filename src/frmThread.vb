@@ -418,8 +418,7 @@ Public Class frmThread
             ssrc = ssrc.Replace("<br/>", vbCrLf)
             ssrc = ssrc.Replace("<br>", vbCrLf)
 
-            Dim sOut As String = ssrc
-            Me.rtbCurrentText.Text = sOut
+            Me.rtbCurrentText.Text = ssrc
             rtbCurrentText.Refresh()
         Catch ex As Exception
         End Try
@@ -855,10 +854,8 @@ Public Class frmThread
     Private Sub setupCurNextChrome(ByVal iburst As Integer, ByVal iline As Integer)
         Dim curBurst As Integer = 0
         Dim nextBurst As Integer = 0
-        Dim sTrans As String = ""
         Dim curLine As Integer = 0
         Dim nextLine As Integer = 0
-        Dim sTemp As String = ""
         curBurst = iburst
         curLine = iline
         ' 
@@ -866,20 +863,17 @@ Public Class frmThread
             nextBurst = curBurst
             If CType(myBursts.Bursts.Item(nextBurst), Burst).captionStyle = CCSTYLETYPE.ROLLUP Then
                 nextLine = 1
-                sTrans = CStr(CType(myBursts.Bursts.Item(nextBurst), Burst).clines.Item(nextLine))
-                Me.rtbNextBurst.Text = sTrans
+                Me.rtbNextBurst.Text = CStr(CType(myBursts.Bursts.Item(nextBurst), Burst).clines.Item(nextLine))
                 Me.lblPendingNum.Text = "Next Caption: " & CStr(nextBurst) & "  Line:" & CStr(nextLine)
             Else
-                sTemp = CType(myBursts.Bursts.Item(nextBurst), Burst).burstPlainText
-                Me.rtbNextBurst.Text = sTemp
+                Me.rtbNextBurst.Text = CType(myBursts.Bursts.Item(nextBurst), Burst).burstPlainText
                 Me.lblPendingNum.Text = "Next Caption: " & CStr(nextBurst)
             End If
 
         Else
             If (curLine + 1) <= CType(myBursts.Bursts.Item(curBurst), Burst).clines.Count Then
                 nextLine = curLine + 1
-                sTrans = CStr(CType(myBursts.Bursts.Item(curBurst), Burst).clines.Item(nextLine))
-                Me.rtbNextBurst.Text = sTrans
+                Me.rtbNextBurst.Text = CStr(CType(myBursts.Bursts.Item(curBurst), Burst).clines.Item(nextLine))
                 Me.lblPendingNum.Text = "Next Caption:" & CStr(curBurst) & "  Line:" & CStr(nextLine)
 
             Else
@@ -892,12 +886,10 @@ Public Class frmThread
                 If CType(myBursts.Bursts.Item(nextBurst), Burst).captionStyle = CCSTYLETYPE.ROLLUP Then
                     nextLine = 1
 
-                    sTrans = CStr(CType(myBursts.Bursts.Item(nextBurst), Burst).clines.Item(nextLine))
-                    Me.rtbNextBurst.Text = sTrans
+                    Me.rtbNextBurst.Text = CStr(CType(myBursts.Bursts.Item(nextBurst), Burst).clines.Item(nextLine))
                     Me.lblPendingNum.Text = "Next Caption: " & CStr(nextBurst) & "  Line:" & CStr(nextLine)
                 Else
-                    sTemp = CType(myBursts.Bursts.Item(nextBurst), Burst).burstPlainText
-                    Me.rtbNextBurst.Text = sTemp
+                    Me.rtbNextBurst.Text = CType(myBursts.Bursts.Item(nextBurst), Burst).burstPlainText
                     Me.lblPendingNum.Text = "Next Caption: " & CStr(nextBurst)
                 End If
             End If
@@ -943,7 +935,6 @@ Public Class frmThread
     Private Function GetTimeSystem() As String
         ' get system time and return it in TC format
 
-        Dim temp As String
         Dim cs As Single
         Dim tempInt As Object
         Dim tmp1 As Object
@@ -958,8 +949,7 @@ Public Class frmThread
         tmp1 = tmp1 Mod 60
         tempInt = Int(tmp3 / 60)
         tmp3 = tmp3 Mod 60
-        temp = Format(tempInt, "00:") & Format(tmp3, "00:") & Format(tmp1, "00:") & Format(tmp2, "00")
-        GetTimeSystem = temp
+        GetTimeSystem = Format(tempInt, "00:") & Format(tmp3, "00:") & Format(tmp1, "00:") & Format(tmp2, "00")
 
     End Function
     ''' <summary>
@@ -1054,11 +1044,10 @@ Public Class frmThread
                             ' adjustment, so 65 frames becomes "00:00:02:05".
                             Min = iValueSecs \ 30
                             iRem = iValueSecs - (30 * Min)   ' modulo
-                            sAdjust = "00:00:" & Format(CInt(Min), "00") & ":" & Format(CInt(iRem), "00")
-                            Dim sOut As String = g_sPendingTime
+                            sAdjust = "00:00:" & Format(Min, "00") & ":" & Format(iRem, "00")
                             ' Eleven characters, so AddTC has positions to overwrite.
                             Dim sA As String = "  :  :  :  "
-                            AddTC(sA, sOut, sAdjust)
+                            AddTC(sA, g_sPendingTime, sAdjust)
                             g_sPendingTime = sA
                         End If
                     End If
@@ -1246,9 +1235,7 @@ Public Class frmThread
         chkAutoReconnect.Checked = bAutoReconnect
         Me.rtbCurrentText.BackColor = PublicVars.g_bgcolor
         Me.rtbCurrentText.ForeColor = PublicVars.g_fgcolor
-        Dim pt As New Point
-        pt = calculateStreamWindowLocation(PublicVars.iStreamCount)
-        Me.Location = pt
+        Me.Location = calculateStreamWindowLocation(PublicVars.iStreamCount)
         Dim i As Integer = InStrRev(filePath, "\")
         If i > 0 Then
             file = Mid(filePath, i + 1)
@@ -1641,9 +1628,7 @@ Public Class frmThread
     ''' "--:--:--:--", yields a wrong value rather than an error.
     ''' </summary>
     Private Function GetFmTC(ByVal s As String, ByVal i As Integer) As Integer
-        Dim k As Integer
-        k = 10 * (Asc(Mid(s, i, 1)) - 48) + Asc(Mid(s, i + 1, 1)) - 48
-        GetFmTC = k
+        GetFmTC = 10 * (Asc(Mid(s, i, 1)) - 48) + Asc(Mid(s, i + 1, 1)) - 48
     End Function
     ''' <summary>
     ''' Writes v as two digits at positions i and i+1 by Mid assignment, which replaces characters
@@ -1661,9 +1646,7 @@ Public Class frmThread
     ''' Example at 30 fps: "00:01:00:15" is 15 + 0 + 1 × 30 × 60 = 1815 frames.
     ''' </summary>
     Private Function TCToFrames(ByVal s As String) As Long
-        Dim l As Long
-        l = 0 + GetFmTC(s, FRM) + GetFmTC(s, SEC) * g_nFileFPS + GetFmTC(s, MNS) * g_nFileFPS * 60 + GetFmTC(s, HRS) * g_nFileFPS * 3600
-        TCToFrames = l
+        TCToFrames = 0 + GetFmTC(s, FRM) + GetFmTC(s, SEC) * g_nFileFPS + GetFmTC(s, MNS) * g_nFileFPS * 60 + GetFmTC(s, HRS) * g_nFileFPS * 3600
 
     End Function
     ''' <summary>
@@ -1673,12 +1656,10 @@ Public Class frmThread
     ''' </summary>
     Private Function diffTCfr(ByVal sBig As String, ByVal sLittle As String) As Long
         Dim sDiffTC As String = Space(11)
-        Dim l As Long
 
         SubtractTC(sDiffTC, sBig, sLittle)
 
-        l = TCToFrames(sDiffTC)
-        Return l
+        Return TCToFrames(sDiffTC)
     End Function
     ''' <summary>
     ''' Strips the colons so both sides compare as fixed-width digit strings, where text order
@@ -1690,7 +1671,6 @@ Public Class frmThread
 
         Dim sStripStr1 As String = ""
         Dim sStripStr2 As String = ""
-        Dim iRet As Integer
 
         If Len(str1) = 11 Then sStripStr1 = Mid(str1, 1, 2) & Mid(str1, 4, 2) & Mid(str1, 7, 2) & Mid(str1, 10, 2)
         If Len(str1) = 8 Then sStripStr1 = str1
@@ -1698,9 +1678,7 @@ Public Class frmThread
         If Len(str2) = 11 Then sStripStr2 = Mid(str2, 1, 2) & Mid(str2, 4, 2) & Mid(str2, 7, 2) & Mid(str2, 10, 2)
         If Len(str2) = 8 Then sStripStr2 = str2
 
-        iRet = StrComp(sStripStr1, sStripStr2)
-
-        strCompTime = iRet
+        strCompTime = StrComp(sStripStr1, sStripStr2)
 
     End Function
 
