@@ -440,8 +440,8 @@ Public Class frmThread
         Dim outBuff(4096) As Byte
         Dim iOutLen As Integer
 
-        Dim sChans As String = ""
-        Dim sStart As String = ""
+        Dim sTC As String = ""
+        Dim sBurst As String = ""
         Dim sBgImage As String = ""
         Dim sImageDir As String = ""
         Dim bBoxOff As Boolean = False
@@ -459,7 +459,7 @@ Public Class frmThread
             Else
                 iBurstNum = Val(s_ith)
             End If
-            myBursts.SomeBurst(iBurstNum + 1, sChans, sStart)
+            myBursts.SomeBurst(iBurstNum + 1, sTC, sBurst)
 
             l_burst = myBursts.CurrentBurst
             langXml = myBursts.LanguageXml
@@ -546,7 +546,7 @@ Public Class frmThread
 
                 ' After a send, the collection moves to the next burst, and that burst's text
                 ' becomes the "Next" preview.
-                Me.myBursts.NextBurst(sChans, sStart)
+                Me.myBursts.NextBurst(sTC, sBurst)
                 iBurstNum = myBursts.m_iCurBurst
                 l_burst = myBursts.Bursts(iBurstNum)
                 sOut = l_burst.burstPlainText
@@ -677,8 +677,8 @@ Public Class frmThread
         Dim outBuff(4096) As Byte
         Dim iOutLen As Integer
 
-        Dim sAlpha As String = ""
-        Dim sWhere As String = ""
+        Dim sTC As String = ""
+        Dim sBurst As String = ""
         Dim sBgImage As String = ""
         Dim sImageDir As String = ""
         Dim bBoxOff As Boolean = False
@@ -693,7 +693,7 @@ Public Class frmThread
             iBurstNum = ithBurst + 1
             iLineNum = ithLine
             If iBurstNum <= myBursts.Bursts.Count Then
-                myBursts.SomeBurst(iBurstNum, sAlpha, sWhere)
+                myBursts.SomeBurst(iBurstNum, sTC, sBurst)
                 l_burst = myBursts.CurrentBurst
                 langXml = myBursts.LanguageXml
                 If iLineNum <= l_burst.clines.Count Then
@@ -905,12 +905,12 @@ Public Class frmThread
 
         Dim iBurstNum As Integer
         Dim l_burst As Burst
-        Dim sBursts As String = ""
-        Dim sWhere As String = ""
+        Dim sTC As String = ""
+        Dim sBurst As String = ""
 
         iBurstNum = Val(s) + 1
 
-        myBursts.SomeBurst(iBurstNum, sBursts, sWhere)
+        myBursts.SomeBurst(iBurstNum, sTC, sBurst)
         l_burst = myBursts.CurrentBurst
 
         setupCurNextChrome(iBurstNum, 0)
@@ -1007,8 +1007,8 @@ Public Class frmThread
 
         Dim sAdjust As String = ""
         Dim iTargetSecondBase As Integer
-        Dim iValueSecs As Integer
-        Dim Min As Integer
+        Dim iValueFrames As Integer
+        Dim iSeconds As Integer
         Dim iRem As Integer
 
         If (g_inputFileType <> PublicVars.fileType.TDS_RWC_RAW) Then
@@ -1038,13 +1038,13 @@ Public Class frmThread
 
                         If (iTargetSecondBase > 5) Then
                             ' convert to ss:ff
-                            iValueSecs = iTargetSecondBase - 5
+                            iValueFrames = iTargetSecondBase - 5
 
-                            ' Min is the seconds field and iRem the frames field of the
+                            ' iSeconds is the seconds field and iRem the frames field of the
                             ' adjustment, so 65 frames becomes "00:00:02:05".
-                            Min = iValueSecs \ 30
-                            iRem = iValueSecs - (30 * Min)   ' modulo
-                            sAdjust = "00:00:" & Format(Min, "00") & ":" & Format(iRem, "00")
+                            iSeconds = iValueFrames \ 30
+                            iRem = iValueFrames - (30 * iSeconds)   ' modulo
+                            sAdjust = "00:00:" & Format(iSeconds, "00") & ":" & Format(iRem, "00")
                             ' Eleven characters, so AddTC has positions to overwrite.
                             Dim sA As String = "  :  :  :  "
                             AddTC(sA, g_sPendingTime, sAdjust)
