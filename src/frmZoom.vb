@@ -63,9 +63,7 @@ Public Class frmZoom
         ' Turns a token containing "/closedcaption?..." into "/closedcaption/seq?...", which is
         ' the address the sequence number is read from.
         sUrl = sUrl.Replace("/closedcaption", "/closedcaption/seq")
-        Dim theInt As Integer
-        theInt = Me.fetchNextSeqNum(sUrl)
-        Me.theNextSeqNum = theInt
+        Me.theNextSeqNum = Me.fetchNextSeqNum(sUrl)
         Me.tbNextSeqNum.Text = theNextSeqNum.ToString
         g_frmMain.Select()
     End Sub
@@ -80,7 +78,7 @@ Public Class frmZoom
         Dim newseq As String
         newseq = Me.fetchNextSeqNum(sUrl).ToString
         Me.theNextSeqNum = newseq
-        Me.tbNextSeqNum.Text = newseq.ToString
+        Me.tbNextSeqNum.Text = newseq
     End Sub
 
     ''' <summary>
@@ -108,7 +106,7 @@ Public Class frmZoom
 
         Dim myseq As Integer
         Try
-            myseq = Integer.Parse(sval.ToString)
+            myseq = Integer.Parse(sval)
             myseq += 1
 
         Catch ex As Exception
