@@ -27,8 +27,7 @@ Public Class frmThread
     Private local_channelADpreshowTrigger = ""
 
     ''' <summary>
-    ''' Values run from 0 to 4. sendMonologueLine and setupCurNextChrome test for 2, which is
-    ''' ROLLUP.
+    ''' Values run from 0 to 4. sendMonologueLine and setupCurNextChrome test for ROLLUP.
     ''' </summary>
     Private Enum CCSTYLETYPE
         NONE
@@ -193,12 +192,12 @@ Public Class frmThread
                 g_sTimeNowEffective = g_sTimeNow
                 l_time = g_sTimeNowEffective
 
-                ' At the end of the script with repeat on, the offset is recomputed (only for time
-                ' source 1 with a file path). The next normal step then seeks again, so playback
-                ' resumes from the burst matching the clock.
+                ' At the end of the script with repeat on, the offset is recomputed (only for the
+                ' system time source with a file path). The next normal step then seeks again, so
+                ' playback resumes from the burst matching the clock.
                 If (myBursts.Count() > 0) And (myBursts.m_iCurBurst = myBursts.Count()) AndAlso PublicVars.bRepeat Then
                     ' need to recompute offset if loop back
-                    If PublicVars.g_iTimeSource = 1 Then
+                    If PublicVars.g_iTimeSource = PublicVars.TIME_SOURCE_SYSTEM Then
                         If Len(PublicVars.g_sFilePath) > 0 Then
                             computeOffset()
                         End If
@@ -293,14 +292,15 @@ Public Class frmThread
         timerClearMessage.Enabled = True
     End Sub
     ''' <summary>
-    ''' For time source 1 the offset is (first burst time − 2 s) − now. Example: a first burst at
-    ''' 01:00:10:00 with now at 00:59:00:00 gives 01:00:08:00 − 00:59:00:00 = "00:01:08:00". If now
-    ''' is later, the result wraps through 24 hours. Other time sources leave g_sOffset untouched.
+    ''' For TIME_SOURCE_SYSTEM the offset is (first burst time − 2 s) − now. Example: a first
+    ''' burst at 01:00:10:00 with now at 00:59:00:00 gives 01:00:08:00 − 00:59:00:00 =
+    ''' "00:01:08:00". If now is later, the result wraps through 24 hours. Other time sources leave
+    ''' g_sOffset untouched.
     ''' </summary>
     Public Sub computeOffset()
 
 
-        If PublicVars.g_iTimeSource = 1 Then
+        If PublicVars.g_iTimeSource = PublicVars.TIME_SOURCE_SYSTEM Then
             Dim sFirstTime As String = "00:00:00:00"
             g_sOffset = "00:00:00:00"
             SubtractTC(sFirstTime, Me.myBursts.FirstTime, "00:00:02:00")
@@ -418,8 +418,7 @@ Public Class frmThread
             ssrc = ssrc.Replace("<br/>", vbCrLf)
             ssrc = ssrc.Replace("<br>", vbCrLf)
 
-            Dim sOut As String = ssrc
-            Me.rtbCurrentText.Text = sOut
+            Me.rtbCurrentText.Text = ssrc
             rtbCurrentText.Refresh()
         Catch ex As Exception
         End Try
@@ -441,8 +440,8 @@ Public Class frmThread
         Dim outBuff(4096) As Byte
         Dim iOutLen As Integer
 
-        Dim sChans As String = ""
-        Dim sStart As String = ""
+        Dim sTC As String = ""
+        Dim sBurst As String = ""
         Dim sBgImage As String = ""
         Dim sImageDir As String = ""
         Dim bBoxOff As Boolean = False
@@ -460,7 +459,7 @@ Public Class frmThread
             Else
                 iBurstNum = Val(s_ith)
             End If
-            myBursts.SomeBurst(iBurstNum + 1, sChans, sStart)
+            myBursts.SomeBurst(iBurstNum + 1, sTC, sBurst)
 
             l_burst = myBursts.CurrentBurst
             langXml = myBursts.LanguageXml
@@ -547,7 +546,7 @@ Public Class frmThread
 
                 ' After a send, the collection moves to the next burst, and that burst's text
                 ' becomes the "Next" preview.
-                Me.myBursts.NextBurst(sChans, sStart)
+                Me.myBursts.NextBurst(sTC, sBurst)
                 iBurstNum = myBursts.m_iCurBurst
                 l_burst = myBursts.Bursts(iBurstNum)
                 sOut = l_burst.burstPlainText
@@ -678,8 +677,8 @@ Public Class frmThread
         Dim outBuff(4096) As Byte
         Dim iOutLen As Integer
 
-        Dim sAlpha As String = ""
-        Dim sWhere As String = ""
+        Dim sTC As String = ""
+        Dim sBurst As String = ""
         Dim sBgImage As String = ""
         Dim sImageDir As String = ""
         Dim bBoxOff As Boolean = False
@@ -694,7 +693,7 @@ Public Class frmThread
             iBurstNum = ithBurst + 1
             iLineNum = ithLine
             If iBurstNum <= myBursts.Bursts.Count Then
-                myBursts.SomeBurst(iBurstNum, sAlpha, sWhere)
+                myBursts.SomeBurst(iBurstNum, sTC, sBurst)
                 l_burst = myBursts.CurrentBurst
                 langXml = myBursts.LanguageXml
                 If iLineNum <= l_burst.clines.Count Then
@@ -827,9 +826,9 @@ Public Class frmThread
 
                     Catch ex As Exception
                     End Try
-                    ' Style value 2 is CCSTYLETYPE.ROLLUP. In that case the preview shows just the
-                    ' sent line; otherwise it shows the whole burst.
-                    If CType(myBursts.Bursts.Item(iBurstNum), Burst).captionStyle = 2 Then
+                    ' For a ROLLUP burst the preview shows just the sent line; otherwise it shows
+                    ' the whole burst.
+                    If CType(myBursts.Bursts.Item(iBurstNum), Burst).captionStyle = CCSTYLETYPE.ROLLUP Then
 
                         sEncoded = CStr(CType(myBursts.Bursts.Item(iBurstNum), Burst).clines.Item(iLineNum))
                         Me.rtbCurrentText.Text = sEncoded
@@ -848,38 +847,33 @@ Public Class frmThread
     End Sub
     ''' <summary>
     ''' Fills the "Next" preview for the item after (iburst, iline). iburst is a 1-based index into
-    ''' Bursts, and an iline of 0 means the burst is just starting. Roll-up bursts (style 2) preview
+    ''' Bursts, and an iline of 0 means the burst is just starting. Roll-up bursts preview
     ''' line by line, and others as a whole. After the last line it moves to the next burst; on the
     ''' last burst it keeps showing that burst.
     ''' </summary>
     Private Sub setupCurNextChrome(ByVal iburst As Integer, ByVal iline As Integer)
         Dim curBurst As Integer = 0
         Dim nextBurst As Integer = 0
-        Dim sTrans As String = ""
         Dim curLine As Integer = 0
         Dim nextLine As Integer = 0
-        Dim sTemp As String = ""
         curBurst = iburst
         curLine = iline
         ' 
         If curLine = 0 Then 'new burst
             nextBurst = curBurst
-            If CType(myBursts.Bursts.Item(nextBurst), Burst).captionStyle = 2 Then
+            If CType(myBursts.Bursts.Item(nextBurst), Burst).captionStyle = CCSTYLETYPE.ROLLUP Then
                 nextLine = 1
-                sTrans = CStr(CType(myBursts.Bursts.Item(nextBurst), Burst).clines.Item(nextLine))
-                Me.rtbNextBurst.Text = sTrans
+                Me.rtbNextBurst.Text = CStr(CType(myBursts.Bursts.Item(nextBurst), Burst).clines.Item(nextLine))
                 Me.lblPendingNum.Text = "Next Caption: " & CStr(nextBurst) & "  Line:" & CStr(nextLine)
             Else
-                sTemp = CType(myBursts.Bursts.Item(nextBurst), Burst).burstPlainText
-                Me.rtbNextBurst.Text = sTemp
+                Me.rtbNextBurst.Text = CType(myBursts.Bursts.Item(nextBurst), Burst).burstPlainText
                 Me.lblPendingNum.Text = "Next Caption: " & CStr(nextBurst)
             End If
 
         Else
             If (curLine + 1) <= CType(myBursts.Bursts.Item(curBurst), Burst).clines.Count Then
                 nextLine = curLine + 1
-                sTrans = CStr(CType(myBursts.Bursts.Item(curBurst), Burst).clines.Item(nextLine))
-                Me.rtbNextBurst.Text = sTrans
+                Me.rtbNextBurst.Text = CStr(CType(myBursts.Bursts.Item(curBurst), Burst).clines.Item(nextLine))
                 Me.lblPendingNum.Text = "Next Caption:" & CStr(curBurst) & "  Line:" & CStr(nextLine)
 
             Else
@@ -889,15 +883,13 @@ Public Class frmThread
                     nextBurst = curBurst
                 End If
 
-                If CType(myBursts.Bursts.Item(nextBurst), Burst).captionStyle = 2 Then
+                If CType(myBursts.Bursts.Item(nextBurst), Burst).captionStyle = CCSTYLETYPE.ROLLUP Then
                     nextLine = 1
 
-                    sTrans = CStr(CType(myBursts.Bursts.Item(nextBurst), Burst).clines.Item(nextLine))
-                    Me.rtbNextBurst.Text = sTrans
+                    Me.rtbNextBurst.Text = CStr(CType(myBursts.Bursts.Item(nextBurst), Burst).clines.Item(nextLine))
                     Me.lblPendingNum.Text = "Next Caption: " & CStr(nextBurst) & "  Line:" & CStr(nextLine)
                 Else
-                    sTemp = CType(myBursts.Bursts.Item(nextBurst), Burst).burstPlainText
-                    Me.rtbNextBurst.Text = sTemp
+                    Me.rtbNextBurst.Text = CType(myBursts.Bursts.Item(nextBurst), Burst).burstPlainText
                     Me.lblPendingNum.Text = "Next Caption: " & CStr(nextBurst)
                 End If
             End If
@@ -913,12 +905,12 @@ Public Class frmThread
 
         Dim iBurstNum As Integer
         Dim l_burst As Burst
-        Dim sBursts As String = ""
-        Dim sWhere As String = ""
+        Dim sTC As String = ""
+        Dim sBurst As String = ""
 
         iBurstNum = Val(s) + 1
 
-        myBursts.SomeBurst(iBurstNum, sBursts, sWhere)
+        myBursts.SomeBurst(iBurstNum, sTC, sBurst)
         l_burst = myBursts.CurrentBurst
 
         setupCurNextChrome(iBurstNum, 0)
@@ -943,7 +935,6 @@ Public Class frmThread
     Private Function GetTimeSystem() As String
         ' get system time and return it in TC format
 
-        Dim temp As String
         Dim cs As Single
         Dim tempInt As Object
         Dim tmp1 As Object
@@ -958,8 +949,7 @@ Public Class frmThread
         tmp1 = tmp1 Mod 60
         tempInt = Int(tmp3 / 60)
         tmp3 = tmp3 Mod 60
-        temp = Format(tempInt, "00:") & Format(tmp3, "00:") & Format(tmp1, "00:") & Format(tmp2, "00")
-        GetTimeSystem = temp
+        GetTimeSystem = Format(tempInt, "00:") & Format(tmp3, "00:") & Format(tmp1, "00:") & Format(tmp2, "00")
 
     End Function
     ''' <summary>
@@ -1017,8 +1007,8 @@ Public Class frmThread
 
         Dim sAdjust As String = ""
         Dim iTargetSecondBase As Integer
-        Dim iValueSecs As Integer
-        Dim Min As Integer
+        Dim iValueFrames As Integer
+        Dim iSeconds As Integer
         Dim iRem As Integer
 
         If (g_inputFileType <> PublicVars.fileType.TDS_RWC_RAW) Then
@@ -1048,17 +1038,16 @@ Public Class frmThread
 
                         If (iTargetSecondBase > 5) Then
                             ' convert to ss:ff
-                            iValueSecs = iTargetSecondBase - 5
+                            iValueFrames = iTargetSecondBase - 5
 
-                            ' Min is the seconds field and iRem the frames field of the
+                            ' iSeconds is the seconds field and iRem the frames field of the
                             ' adjustment, so 65 frames becomes "00:00:02:05".
-                            Min = iValueSecs \ 30
-                            iRem = iValueSecs - (30 * Min)   ' modulo
-                            sAdjust = "00:00:" & Format(CInt(Min), "00") & ":" & Format(CInt(iRem), "00")
-                            Dim sOut As String = g_sPendingTime
+                            iSeconds = iValueFrames \ 30
+                            iRem = iValueFrames - (30 * iSeconds)   ' modulo
+                            sAdjust = "00:00:" & Format(iSeconds, "00") & ":" & Format(iRem, "00")
                             ' Eleven characters, so AddTC has positions to overwrite.
                             Dim sA As String = "  :  :  :  "
-                            AddTC(sA, sOut, sAdjust)
+                            AddTC(sA, g_sPendingTime, sAdjust)
                             g_sPendingTime = sA
                         End If
                     End If
@@ -1246,9 +1235,7 @@ Public Class frmThread
         chkAutoReconnect.Checked = bAutoReconnect
         Me.rtbCurrentText.BackColor = PublicVars.g_bgcolor
         Me.rtbCurrentText.ForeColor = PublicVars.g_fgcolor
-        Dim pt As New Point
-        pt = calculateStreamWindowLocation(PublicVars.iStreamCount)
-        Me.Location = pt
+        Me.Location = calculateStreamWindowLocation(PublicVars.iStreamCount)
         Dim i As Integer = InStrRev(filePath, "\")
         If i > 0 Then
             file = Mid(filePath, i + 1)
@@ -1565,33 +1552,33 @@ Public Class frmThread
         Dim nBorrow As Integer
 
         nMax = g_nFileFPS
-        nDif = GetFmTC(s1, 10) - GetFmTC(s2, 10)
+        nDif = GetFmTC(s1, FRM) - GetFmTC(s2, FRM)
         nBorrow = 0
         If nDif < 0 Then
             nBorrow = nBorrow + 1
             nDif = nDif + nMax
         End If
-        PutToTC(d, 10, nDif)
-        nDif = GetFmTC(s1, 7) - GetFmTC(s2, 7) - nBorrow
+        PutToTC(d, FRM, nDif)
+        nDif = GetFmTC(s1, SEC) - GetFmTC(s2, SEC) - nBorrow
         nBorrow = 0
         If nDif < 0 Then
             nBorrow = nBorrow + 1
             nDif = nDif + 60
         End If
-        PutToTC(d, 7, nDif)
-        nDif = GetFmTC(s1, 4) - GetFmTC(s2, 4) - nBorrow
+        PutToTC(d, SEC, nDif)
+        nDif = GetFmTC(s1, MNS) - GetFmTC(s2, MNS) - nBorrow
         nBorrow = 0
         If nDif < 0 Then
             nBorrow = nBorrow + 1
             nDif = nDif + 60
         End If
-        PutToTC(d, 4, nDif)
-        nDif = GetFmTC(s1, 1) - GetFmTC(s2, 1) - nBorrow
+        PutToTC(d, MNS, nDif)
+        nDif = GetFmTC(s1, HRS) - GetFmTC(s2, HRS) - nBorrow
         nBorrow = 0   ' nobody is goint to ask about the next numher after 23
         If nDif < 0 Then
             nDif = nDif + 24
         End If
-        PutToTC(d, 1, nDif)
+        PutToTC(d, HRS, nDif)
     End Sub
     ''' <summary>
     ''' Adds the two times field by field with a carry into the next field. Example at 30 fps:
@@ -1606,33 +1593,33 @@ Public Class frmThread
         Dim nBorrow As Integer
 
         nMax = g_nFileFPS
-        nDif = GetFmTC(s1, 10) + GetFmTC(s2, 10)
+        nDif = GetFmTC(s1, FRM) + GetFmTC(s2, FRM)
         nBorrow = 0
         If nDif >= nMax Then
             nBorrow = nBorrow + 1
             nDif = nDif - nMax
         End If
-        PutToTC(s, 10, nDif)
-        nDif = GetFmTC(s1, 7) + GetFmTC(s2, 7) + nBorrow
+        PutToTC(s, FRM, nDif)
+        nDif = GetFmTC(s1, SEC) + GetFmTC(s2, SEC) + nBorrow
         nBorrow = 0
         If nDif > 59 Then
             nBorrow = nBorrow + 1
             nDif = nDif - 60
         End If
-        PutToTC(s, 7, nDif)
-        nDif = GetFmTC(s1, 4) + GetFmTC(s2, 4) + nBorrow
+        PutToTC(s, SEC, nDif)
+        nDif = GetFmTC(s1, MNS) + GetFmTC(s2, MNS) + nBorrow
         nBorrow = 0
         If nDif > 59 Then
             nBorrow = nBorrow + 1
             nDif = nDif - 60
         End If
-        PutToTC(s, 4, nDif)
-        nDif = GetFmTC(s1, 1) + GetFmTC(s2, 1) + nBorrow
+        PutToTC(s, MNS, nDif)
+        nDif = GetFmTC(s1, HRS) + GetFmTC(s2, HRS) + nBorrow
         nBorrow = 0
         If nDif > 23 Then
             nDif = nDif - 24
         End If
-        PutToTC(s, 1, nDif)
+        PutToTC(s, HRS, nDif)
     End Sub
 
     ''' <summary>
@@ -1641,9 +1628,7 @@ Public Class frmThread
     ''' "--:--:--:--", yields a wrong value rather than an error.
     ''' </summary>
     Private Function GetFmTC(ByVal s As String, ByVal i As Integer) As Integer
-        Dim k As Integer
-        k = 10 * (Asc(Mid(s, i, 1)) - 48) + Asc(Mid(s, i + 1, 1)) - 48
-        GetFmTC = k
+        GetFmTC = 10 * (Asc(Mid(s, i, 1)) - 48) + Asc(Mid(s, i + 1, 1)) - 48
     End Function
     ''' <summary>
     ''' Writes v as two digits at positions i and i+1 by Mid assignment, which replaces characters
@@ -1661,9 +1646,7 @@ Public Class frmThread
     ''' Example at 30 fps: "00:01:00:15" is 15 + 0 + 1 × 30 × 60 = 1815 frames.
     ''' </summary>
     Private Function TCToFrames(ByVal s As String) As Long
-        Dim l As Long
-        l = 0 + GetFmTC(s, 10) + GetFmTC(s, 7) * g_nFileFPS + GetFmTC(s, 4) * g_nFileFPS * 60 + GetFmTC(s, 1) * g_nFileFPS * 3600
-        TCToFrames = l
+        TCToFrames = 0 + GetFmTC(s, FRM) + GetFmTC(s, SEC) * g_nFileFPS + GetFmTC(s, MNS) * g_nFileFPS * 60 + GetFmTC(s, HRS) * g_nFileFPS * 3600
 
     End Function
     ''' <summary>
@@ -1673,12 +1656,10 @@ Public Class frmThread
     ''' </summary>
     Private Function diffTCfr(ByVal sBig As String, ByVal sLittle As String) As Long
         Dim sDiffTC As String = Space(11)
-        Dim l As Long
 
         SubtractTC(sDiffTC, sBig, sLittle)
 
-        l = TCToFrames(sDiffTC)
-        Return l
+        Return TCToFrames(sDiffTC)
     End Function
     ''' <summary>
     ''' Strips the colons so both sides compare as fixed-width digit strings, where text order
@@ -1690,7 +1671,6 @@ Public Class frmThread
 
         Dim sStripStr1 As String = ""
         Dim sStripStr2 As String = ""
-        Dim iRet As Integer
 
         If Len(str1) = 11 Then sStripStr1 = Mid(str1, 1, 2) & Mid(str1, 4, 2) & Mid(str1, 7, 2) & Mid(str1, 10, 2)
         If Len(str1) = 8 Then sStripStr1 = str1
@@ -1698,9 +1678,7 @@ Public Class frmThread
         If Len(str2) = 11 Then sStripStr2 = Mid(str2, 1, 2) & Mid(str2, 4, 2) & Mid(str2, 7, 2) & Mid(str2, 10, 2)
         If Len(str2) = 8 Then sStripStr2 = str2
 
-        iRet = StrComp(sStripStr1, sStripStr2)
-
-        strCompTime = iRet
+        strCompTime = StrComp(sStripStr1, sStripStr2)
 
     End Function
 
