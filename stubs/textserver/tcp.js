@@ -1,4 +1,4 @@
-// Stand-in for the "tcp" entrance-ramp node program that CC Theater starts (frmTimecode.4.vb,
+// Stand-in for the "tcp" entrance-ramp node program that CC Theater starts (frmTimecode.ServerAndSerial.vb,
 // startNodeJs) as:  node tcp -p <StreamPort> --textServer=http://<host>:<port>
 // Stream windows (frmThread.vb) connect here by TCP and write, with no framing:
 //   <login user=".." password=".." program=".." type=".." language=".." src=".."/>

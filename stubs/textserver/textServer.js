@@ -1,4 +1,4 @@
-// Stand-in for the "textServer" node program that CC Theater starts (frmTimecode.4.vb,
+// Stand-in for the "textServer" node program that CC Theater starts (frmTimecode.ServerAndSerial.vb,
 // startNodeJs) as:
 //   node textServer --port=P [--sslPort=S [--certDir=C]] --defaultRoute=R --specialDir=D
 // It takes captions from the tcp stand-in (POST /caption?channel=program,type,language with a
