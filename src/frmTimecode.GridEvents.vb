@@ -17,7 +17,7 @@ Partial Public Class frmTimecode
     ''' burst 1 and row 4 becomes burst 5. myBursts must be assigned before the first mouse-up on
     ''' the grid.
     ''' </summary>
-    Private Sub dgv_MouseUp(sender As Object, e As MouseEventArgs) Handles someDgv.MouseUp
+    Private Sub dgv_MouseUp(sender As Object, e As MouseEventArgs) Handles dgvGuideTrack.MouseUp
         ' The grid is scrolled before the current burst is set, and the burst is taken from
         ' PublicVars.dgv's current row rather than from sender.
         dgv_code.dgvScrollSelectedToSpot(1)
@@ -32,7 +32,7 @@ Partial Public Class frmTimecode
     ''' RowPrePaint fires on every repaint of every row, so the active caption follows the selected
     ''' row each time the grid redraws, not only when the selection changes.
     ''' </summary>
-    Sub dgv_RowPrePaint(sender As Object, e As DataGridViewRowPrePaintEventArgs) Handles someDgv.RowPrePaint
+    Sub dgv_RowPrePaint(sender As Object, e As DataGridViewRowPrePaintEventArgs) Handles dgvGuideTrack.RowPrePaint
         ' State is a set of flags, so the Selected bit is masked out; a selected row that is also
         ' visible or displayed still matches.
         If (e.State And DataGridViewElementStates.Selected) = DataGridViewElementStates.Selected Then

@@ -14,7 +14,7 @@ Partial Public Class frmTimecode
 
     '-----------------------
 
-    Private Sub dgv_CellPainting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellPaintingEventArgs) Handles someDgv.CellPainting
+    Private Sub dgv_CellPainting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellPaintingEventArgs) Handles dgvGuideTrack.CellPainting
 
         Dim iCol As Integer = 0
         Dim iRow As Integer = 0
@@ -66,9 +66,9 @@ Partial Public Class frmTimecode
         ' draw cell contents
 
         If e.ColumnIndex = -1 Then
-            e.Graphics.DrawString(sText, someDgv.RowHeadersDefaultCellStyle.Font, myBrush, e.CellBounds.X, e.CellBounds.Y)
+            e.Graphics.DrawString(sText, dgvGuideTrack.RowHeadersDefaultCellStyle.Font, myBrush, e.CellBounds.X, e.CellBounds.Y)
         Else
-            e.Graphics.DrawString(sText, someDgv.DefaultCellStyle.Font, myBrush, e.CellBounds.X, e.CellBounds.Y)
+            e.Graphics.DrawString(sText, dgvGuideTrack.DefaultCellStyle.Font, myBrush, e.CellBounds.X, e.CellBounds.Y)
         End If
 
         ' draw cell borders
@@ -487,7 +487,7 @@ L0:
         '---------------------------------------
         ' INIT DGV
 
-        dgv = someDgv
+        dgv = dgvGuideTrack
         dgv.TabIndex = 1
         dgv.AllowUserToAddRows = False
         dgv.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.None

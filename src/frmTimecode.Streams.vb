@@ -338,7 +338,7 @@ Partial Public Class frmTimecode
     Private Sub ArrangeWindowsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ArrangeWindowsToolStripMenuItem.Click
         Me.Invoke(arngWindows)
         Me.Activate()
-        someDgv.Focus()
+        dgvGuideTrack.Focus()
     End Sub
 
     Private Sub disconnectStreams()
@@ -443,7 +443,7 @@ Partial Public Class frmTimecode
             zoomUIsetup(bZoomMode)
         End If
         Me.Activate()
-        someDgv.Focus()
+        dgvGuideTrack.Focus()
 
     End Sub
 
@@ -635,7 +635,7 @@ update_dgv:
                     Exit Sub
                 End If
                 preshowIndexStart = 1
-                preshowIndexEnd = someDgv.Rows.Count
+                preshowIndexEnd = dgvGuideTrack.Rows.Count
             End If
             lblPreshowLoop.Visible = True
             dgv_code.dgvSetSelection(preshowIndexStart - 1)
@@ -647,7 +647,7 @@ update_dgv:
             DemoModeToolStripMenuItem.Checked = False
             ' On stop, the selection moves to the row after the preshow, burst preshowIndexEnd +
             ' 1, but only if such a row exists. Monologue state is set to match that burst.
-            If preshowIndexEnd < someDgv.Rows.Count Then
+            If preshowIndexEnd < dgvGuideTrack.Rows.Count Then
                 If myBursts.getIthBurst(preshowIndexEnd + 1).captionStyle = CCSTYLETYPE.MONOLOGUE Then
                     bInMonologue = True
                 Else
@@ -690,7 +690,7 @@ update_dgv:
         r.Close()
 
         frmEditor.addNumbers()
-        Dim mb As Burst = myBursts.Item(someDgv.SelectedRows(0).Index + 1)
+        Dim mb As Burst = myBursts.Item(dgvGuideTrack.SelectedRows(0).Index + 1)
         If mb.clines.Count > 0 Then
             tosearch = mb.clines(1)
             Dim i As Integer = InStr(frmEditor.rtbFile.Text, tosearch)

@@ -306,26 +306,26 @@ Partial Public Class frmTimecode
     ''' tips are off, on header rows and past the last row. Outside cells the previous tip is left
     ''' as it is.
     ''' </summary>
-    Private Sub someDgv_MouseMove(sender As Object, e As MouseEventArgs) Handles someDgv.MouseMove
+    Private Sub dgvGuideTrack_MouseMove(sender As Object, e As MouseEventArgs) Handles dgvGuideTrack.MouseMove
         If (bShowTooltipGuideTrack = False) Then
-            g_frmMain.dgvToolTip.SetToolTip(Me.someDgv, "")
+            g_frmMain.dgvToolTip.SetToolTip(Me.dgvGuideTrack, "")
             Return
         End If
         Dim iRow As Integer
         Dim sTip As String = ""
-        Dim hitTestInfo As DataGridView.HitTestInfo = Me.someDgv.HitTest(e.X, e.Y)
+        Dim hitTestInfo As DataGridView.HitTestInfo = Me.dgvGuideTrack.HitTest(e.X, e.Y)
         If hitTestInfo.Type = DataGridViewHitTestType.Cell Then
             iRow = hitTestInfo.RowIndex
             If (iRow < 0) Then
-                g_frmMain.dgvToolTip.SetToolTip(Me.someDgv, "")
+                g_frmMain.dgvToolTip.SetToolTip(Me.dgvGuideTrack, "")
                 Return
             End If
-            If (iRow < Me.someDgv.Rows.Count) Then
+            If (iRow < Me.dgvGuideTrack.Rows.Count) Then
                 sTip = g_frmMain.myBursts.getComments(iRow + 1)
-                g_frmMain.dgvToolTip.SetToolTip(Me.someDgv, sTip)
+                g_frmMain.dgvToolTip.SetToolTip(Me.dgvGuideTrack, sTip)
 
             Else
-                g_frmMain.dgvToolTip.SetToolTip(Me.someDgv, "")
+                g_frmMain.dgvToolTip.SetToolTip(Me.dgvGuideTrack, "")
             End If
 
 

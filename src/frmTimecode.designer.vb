@@ -99,7 +99,7 @@ Partial Class frmTimecode
         Me.timerSetPrivateDir = New System.Windows.Forms.Timer(Me.components)
         Me.timerScroll = New System.Windows.Forms.Timer(Me.components)
         Me.TimerActivateCCTheater = New System.Windows.Forms.Timer(Me.components)
-        Me.someDgv = New System.Windows.Forms.DataGridView()
+        Me.dgvGuideTrack = New System.Windows.Forms.DataGridView()
         Me.dgvToolTip = New System.Windows.Forms.ToolTip(Me.components)
         Me.MenuStrip1.SuspendLayout()
         Me.ToolStripStatusBar.SuspendLayout()
@@ -108,7 +108,7 @@ Partial Class frmTimecode
         Me.GroupBox5.SuspendLayout()
         Me.GroupBox9.SuspendLayout()
         Me.panelAdvanced.SuspendLayout()
-        CType(Me.someDgv, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.dgvGuideTrack, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'rtbCurrentText
@@ -943,16 +943,16 @@ Partial Class frmTimecode
         '
         Me.TimerActivateCCTheater.Interval = 1000
         '
-        'someDgv
+        'dgvGuideTrack
         '
-        Me.someDgv.AccessibleDescription = "guide track events"
-        Me.someDgv.AccessibleName = "guide track events"
-        Me.someDgv.AllowDrop = True
-        Me.someDgv.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+        Me.dgvGuideTrack.AccessibleDescription = "guide track events"
+        Me.dgvGuideTrack.AccessibleName = "guide track events"
+        Me.dgvGuideTrack.AllowDrop = True
+        Me.dgvGuideTrack.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.someDgv.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
-        Me.someDgv.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.AllCells
+        Me.dgvGuideTrack.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
+        Me.dgvGuideTrack.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.AllCells
         DataGridViewCellStyle18.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
         DataGridViewCellStyle18.BackColor = System.Drawing.SystemColors.ControlDark
         DataGridViewCellStyle18.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -960,11 +960,11 @@ Partial Class frmTimecode
         DataGridViewCellStyle18.SelectionBackColor = System.Drawing.SystemColors.Highlight
         DataGridViewCellStyle18.SelectionForeColor = System.Drawing.SystemColors.HighlightText
         DataGridViewCellStyle18.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
-        Me.someDgv.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle18
-        Me.someDgv.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
-        Me.someDgv.Location = New System.Drawing.Point(438, 56)
-        Me.someDgv.MultiSelect = False
-        Me.someDgv.Name = "someDgv"
+        Me.dgvGuideTrack.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle18
+        Me.dgvGuideTrack.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.dgvGuideTrack.Location = New System.Drawing.Point(438, 56)
+        Me.dgvGuideTrack.MultiSelect = False
+        Me.dgvGuideTrack.Name = "dgvGuideTrack"
         DataGridViewCellStyle19.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
         DataGridViewCellStyle19.BackColor = System.Drawing.SystemColors.ControlDark
         DataGridViewCellStyle19.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -972,10 +972,10 @@ Partial Class frmTimecode
         DataGridViewCellStyle19.SelectionBackColor = System.Drawing.SystemColors.Highlight
         DataGridViewCellStyle19.SelectionForeColor = System.Drawing.SystemColors.HighlightText
         DataGridViewCellStyle19.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
-        Me.someDgv.RowHeadersDefaultCellStyle = DataGridViewCellStyle19
-        Me.someDgv.ShowCellToolTips = False
-        Me.someDgv.Size = New System.Drawing.Size(482, 457)
-        Me.someDgv.TabIndex = 7
+        Me.dgvGuideTrack.RowHeadersDefaultCellStyle = DataGridViewCellStyle19
+        Me.dgvGuideTrack.ShowCellToolTips = False
+        Me.dgvGuideTrack.Size = New System.Drawing.Size(482, 457)
+        Me.dgvGuideTrack.TabIndex = 7
         '
         'dgvToolTip
         '
@@ -992,7 +992,7 @@ Partial Class frmTimecode
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.SystemColors.ControlDark
         Me.ClientSize = New System.Drawing.Size(927, 538)
-        Me.Controls.Add(Me.someDgv)
+        Me.Controls.Add(Me.dgvGuideTrack)
         Me.Controls.Add(Me.btnSendCaption)
         Me.Controls.Add(Me.lblPreshowLoop)
         Me.Controls.Add(Me.panelAdvanced)
@@ -1020,7 +1020,7 @@ Partial Class frmTimecode
         Me.GroupBox9.PerformLayout()
         Me.panelAdvanced.ResumeLayout(False)
         Me.panelAdvanced.PerformLayout()
-        CType(Me.someDgv, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.dgvGuideTrack, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

@@ -42,7 +42,7 @@ Partial Public Class frmTimecode
     Friend WithEvents tbLocalTCP As System.Windows.Forms.TextBox
     Friend WithEvents tbExternalTCP As System.Windows.Forms.TextBox
     Friend WithEvents TimerActivateCCTheater As System.Windows.Forms.Timer
-    Friend WithEvents someDgv As System.Windows.Forms.DataGridView
+    Friend WithEvents dgvGuideTrack As System.Windows.Forms.DataGridView
     Friend WithEvents dgvToolTip As System.Windows.Forms.ToolTip
 
     ' *********************************************************************************************

@@ -54,7 +54,7 @@ Public Class frmZoom
 
         Me.tbToken.SelectionStart = Me.tbToken.SelectionLength
         g_frmMain.Activate()
-        g_frmMain.someDgv.Focus()
+        g_frmMain.dgvGuideTrack.Focus()
     End Sub
 
     Private Sub btnFetchSeqNum_Click(sender As Object, e As EventArgs) Handles btnFetchSeqNum.Click
@@ -220,7 +220,7 @@ Public Class frmZoom
         ' is not typed.
         If e.KeyCode = Keys.Space Then
             g_frmMain.Activate()
-            g_frmMain.someDgv.Focus()
+            g_frmMain.dgvGuideTrack.Focus()
             e.SuppressKeyPress = True
         End If
     End Sub

@@ -82,11 +82,11 @@ Public Class CaptioningTests
         Assert.StartsWith("Hi you ", frm.rtbNextBurst.Text)
         ' A click on the third row makes it the one to send.
         PublicVars.dgv.CurrentCell = PublicVars.dgv.Rows(2).Cells(0)
-        callPrivate(frm, "dgv_MouseUp", frm.someDgv, New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0))
+        callPrivate(frm, "dgv_MouseUp", frm.dgvGuideTrack, New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0))
         Assert.Equal(3, frm.myBursts.m_iCurBurst)
         ' A click on an empty grid changes nothing.
         dgv_code.dgvClear()
-        callPrivate(frm, "dgv_MouseUp", frm.someDgv, New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0))
+        callPrivate(frm, "dgv_MouseUp", frm.dgvGuideTrack, New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0))
         Assert.Equal(3, frm.myBursts.m_iCurBurst)
     End Sub
 
@@ -116,9 +116,9 @@ Public Class CaptioningTests
         Assert.Equal(2, row())
         Assert.Equal("[comment] not found", frm.sbStatus.Text)
         ' Hovering over the third row shows its comment.
-        Dim r As Rectangle = frm.someDgv.GetCellDisplayRectangle(0, 2, False)
-        callPrivate(frm, "someDgv_MouseMove", frm.someDgv, New MouseEventArgs(MouseButtons.None, 0, r.X + 5, r.Y + 5, 0))
-        Assert.Equal("; second comment", frm.dgvToolTip.GetToolTip(frm.someDgv))
+        Dim r As Rectangle = frm.dgvGuideTrack.GetCellDisplayRectangle(0, 2, False)
+        callPrivate(frm, "dgvGuideTrack_MouseMove", frm.dgvGuideTrack, New MouseEventArgs(MouseButtons.None, 0, r.X + 5, r.Y + 5, 0))
+        Assert.Equal("; second comment", frm.dgvToolTip.GetToolTip(frm.dgvGuideTrack))
     End Sub
 
     <Fact>

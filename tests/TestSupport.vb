@@ -10,7 +10,7 @@ Module TestSupport
         If theForm Is Nothing Then
             theForm = ccTheater.My.MyProject.Forms.frmTimecode
             Dim hWnd As IntPtr = theForm.Handle
-            PublicVars.dgv = theForm.someDgv
+            PublicVars.dgv = theForm.dgvGuideTrack
             PublicVars.dgv.AllowUserToAddRows = False
             PublicVars.g_parentForm = theForm
             PublicVars.g_frmMain = theForm
