@@ -11,7 +11,7 @@ Public Class frmSendButton
         frmTimecode.doSendCurrentCaption()
     End Sub
 
-    Private Sub frmSendButto_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub frmSendButton_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
         Select Case e.KeyCode
             Case Keys.M
                 ' Only Ctrl+M acts; a plain M is ignored.

@@ -722,7 +722,7 @@ Partial Public Class frmTimecode
         End Try
     End Function
 
-    Private Sub mlb_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles dgvGuideTrack.DragDrop
+    Private Sub dgv_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles dgvGuideTrack.DragDrop
         If e.Data.GetDataPresent(DataFormats.FileDrop) Then
             Dim filePaths As String() = CType(e.Data.GetData(DataFormats.FileDrop), String())
             ' how do we know whether it was a file or a folder?
@@ -738,7 +738,7 @@ Partial Public Class frmTimecode
 
     End Sub
 
-    Private Sub mlb_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles dgvGuideTrack.DragEnter
+    Private Sub dgv_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles dgvGuideTrack.DragEnter
         If e.Data.GetDataPresent(DataFormats.FileDrop) Then
             e.Effect = DragDropEffects.All
         End If

@@ -265,7 +265,7 @@ Partial Public Class frmTimecode
 
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles btnSendCaption.Click
+    Private Sub btnSendCaption_Click(sender As Object, e As EventArgs) Handles btnSendCaption.Click
         doSendCurrentCaption()
     End Sub
 

@@ -126,7 +126,7 @@ Public Class ScriptTests
 
         Dim sDropped As String = writeTemp("dropped.txt", "Big dog" & vbLf)
         answerDialogs(DialogResult.OK, Sub()
-                                           callPrivate(frm, "mlb_DragDrop", frm.dgvGuideTrack, dropOf(sDropped))
+                                           callPrivate(frm, "dgv_DragDrop", frm.dgvGuideTrack, dropOf(sDropped))
                                            waitForStreamsToClose(frm)
                                        End Sub)
         Assert.Equal(sDropped, frm.tbFile.Text)
