@@ -14,7 +14,7 @@ Partial Public Class frmTimecode
 
         Dim szFilePathOnly As String
 
-        Dim strPrevIt As String = ""
+        Dim strPrevCaptionStyle As String = ""
         Dim strPrevColor As String = ""
         Dim strPrevBgColor As String = ""
         Dim strPrevSize As String = ""
@@ -402,9 +402,9 @@ Partial Public Class frmTimecode
 
                 newitem = newitem & IIf(aBurst.isContinuation, "--continue", "")
 
-                newitem = newitem & IIf(strCaptionStyle <> strPrevIt, " ***** " & PublicVars.itoeCaptionStyle(aBurst.captionStyle).ToUpper, "")
+                newitem = newitem & IIf(strCaptionStyle <> strPrevCaptionStyle, " ***** " & PublicVars.itoeCaptionStyle(aBurst.captionStyle).ToUpper, "")
 
-                strPrevIt = strCaptionStyle
+                strPrevCaptionStyle = strCaptionStyle
 
                 newitem = newitem & IIf(aBurst.preformat, " *** PREFORMAT", "")
 
@@ -862,17 +862,17 @@ Partial Public Class frmTimecode
 
         strLine21Frame = ""
 
-        Dim reflectTC As String = ""
+        Dim strDecoded As String = ""
 
         'decode all the line21 characters it contains
         For i = 1 To Len(strInputBurst)
 
             ' this function appends the output of the translation to the end of a dataMemory object
-            Line21ToDataWall.L21Decode(Mid$(strInputBurst, i, 1), reflectTC)
+            Line21ToDataWall.L21Decode(Mid$(strInputBurst, i, 1), strDecoded)
 
-            ' reflectTC is overwritten by each decode call, so it is appended once per input
+            ' strDecoded is overwritten by each decode call, so it is appended once per input
             ' character.
-            strLine21Frame = strLine21Frame & reflectTC
+            strLine21Frame = strLine21Frame & strDecoded
 
         Next
 

@@ -107,13 +107,13 @@ Partial Public Class frmTimecode
     Private Function CheckIfNodeRunning() As Integer 'Count of Running Processes
         ' The count covers every process named node on the machine, not only ones this program
         ' started.
-        p = Process.GetProcessesByName("node")
-        Return p.Count
+        nodeProcesses = Process.GetProcessesByName("node")
+        Return nodeProcesses.Count
     End Function
 
     Public Sub KillRunningNodes()
-        p = Process.GetProcessesByName("node")
-        For Each proc As Process In p
+        nodeProcesses = Process.GetProcessesByName("node")
+        For Each proc As Process In nodeProcesses
             proc.Kill()
         Next
     End Sub
@@ -349,15 +349,15 @@ Partial Public Class frmTimecode
         Dim sTimeNow As String
         Dim hh, mm, ss, ff
         ff = Int((Int(tmNow * 1000) Mod 1000) * 30 / 1000)
-        hh = Int(tmNow) 'Seconds from midnight
-        mm = Int(hh / 60) 'Minutes from midnight
-        ss = Int(mm / 60) 'Hours from midnight
-        hh = hh Mod 60 'Seconds of this minute
+        ss = Int(tmNow) 'Seconds from midnight
+        mm = Int(ss / 60) 'Minutes from midnight
+        hh = Int(mm / 60) 'Hours from midnight
+        ss = ss Mod 60 'Seconds of this minute
         mm = mm Mod 60 'minutes of this hour
 
-        ' Fields come out as hours (ss), minutes (mm), seconds (hh) and frames at 30 per second.
+        ' Fields come out as hours (hh), minutes (mm), seconds (ss) and frames at 30 per second.
         ' For example, 3725.5 s gives "01:02:05:15".
-        sTimeNow = Format(ss, "00:") & Format(mm, "00:") & Format(hh, "00:") & Format(ff, "00")
+        sTimeNow = Format(hh, "00:") & Format(mm, "00:") & Format(ss, "00:") & Format(ff, "00")
 
         Return sTimeNow
     End Function

@@ -20,7 +20,7 @@ Partial Public Class frmTimecode
         '* This is NOT called for loading CEA-608
         '***
         Dim iLen As Integer, i As Integer
-        Dim iCtrlCount As Integer, iFoo As Integer
+        Dim iCtrlCount As Integer, iCtrlTime As Integer
         Dim iStart As Integer, iEnd As Integer
 
         ' Only TDS_LINE_21 input gets compensated. The two other tests do not change the result.
@@ -36,17 +36,17 @@ Partial Public Class frmTimecode
             Next
 
             ' Each control character is counted as two characters of display time. They are taken
-            ' out of iLen and added back through iFoo, which doubles again under auto pair
+            ' out of iLen and added back through iCtrlTime, which doubles again under auto pair
             ' doubling.
-            iFoo = iCtrlCount * 2
-            iLen = iLen - iFoo
+            iCtrlTime = iCtrlCount * 2
+            iLen = iLen - iCtrlTime
             If g_bAutoPairDoubling Then
-                iFoo = iFoo * 2
+                iCtrlTime = iCtrlTime * 2
             End If
 
             ' iLen is now  character count (without spaces) of how long it should take to 
             ' read PLUS control characters..  We'll figure two chars per frame
-            iStart = CInt((iLen + iFoo) / 2)
+            iStart = CInt((iLen + iCtrlTime) / 2)
 
             ' The lead time is the frame count at two characters per frame, minus five frames.
             ' Short captions of five frames or less are left alone.
@@ -54,16 +54,16 @@ Partial Public Class frmTimecode
                 'subtraction code
                 Dim sLower As String
                 Dim sUpper As String
-                Dim ss As Integer, mm As Integer
+                Dim ff As Integer, ss As Integer
                 Dim iFinal As Integer
                 Dim sPrevious As String, s As String
 
                 iFinal = iStart - 5
                 ' This split assumes 30 frames per second whatever g_nFileFPS is. For example,
                 ' iFinal 45 gives "00:00:01:15". The frames are written in the last field.
-                mm = iFinal \ 30
-                ss = iFinal - (mm * 30)
-                sLower = "00:00:" & Format(mm, "00") & ":" & Format(ss, "00")
+                ss = iFinal \ 30
+                ff = iFinal - (ss * 30)
+                sLower = "00:00:" & Format(ss, "00") & ":" & Format(ff, "00")
 
                 'now, addition code
                 sPrevious = g_sPendingTime
@@ -378,7 +378,7 @@ Partial Public Class frmTimecode
 
     End Function
 
-    Private Sub showStartupBarker(bfoo1 As Boolean)
+    Private Sub showStartupBarker(bDoIt As Boolean)
         DataWall.showStartupBarker(True)
     End Sub
 

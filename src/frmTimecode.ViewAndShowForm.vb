@@ -608,9 +608,8 @@ Public Class showFormClass
 
     ''' <summary>
     ''' Builds an hours:minutes:seconds:frames string from Microsoft.VisualBasic.Timer (seconds
-    ''' since midnight) at 30 frames per second. The names do not match their contents: HH ends up
-    ''' holding seconds, MM minutes and SS hours, so the Format call below emits SS, MM, HH, FF in
-    ''' that order.
+    ''' since midnight) at 30 frames per second. The Format call below emits HH, MM, SS, FF in that
+    ''' order.
     ''' </summary>
     Private Function GetTimeSystem() As String
         Dim s As String
@@ -620,13 +619,13 @@ Public Class showFormClass
         ' The millisecond part is scaled to a whole frame count, 0..29. Example: Timer = 3723.5
         ' gives 500 ms, so FF = 15, and the result is "01:02:03:15".
         FF = Int((Int(tSng * 1000) Mod 1000) * 30 / 1000)
-        HH = Int(tSng)
-        MM = Int(HH / 60)
-        HH = HH Mod 60
-        SS = Int(MM / 60)
+        SS = Int(tSng)
+        MM = Int(SS / 60)
+        SS = SS Mod 60
+        HH = Int(MM / 60)
         MM = MM Mod 60
 
-        s = Microsoft.VisualBasic.Format(SS, "00:") & Microsoft.VisualBasic.Format(MM, "00:") & Microsoft.VisualBasic.Format(HH, "00:") & Microsoft.VisualBasic.Format(FF, "00")
+        s = Microsoft.VisualBasic.Format(HH, "00:") & Microsoft.VisualBasic.Format(MM, "00:") & Microsoft.VisualBasic.Format(SS, "00:") & Microsoft.VisualBasic.Format(FF, "00")
         Return s
 
     End Function

@@ -117,7 +117,7 @@ Partial Public Class frmTimecode
     Private Const WM_NCLBUTTONDOWN As Long = &HA1
     Private Const WM_NCLBUTTONUP As Long = &HA2
     Private IsMouseDown As Boolean
-    Dim p() As System.Diagnostics.Process
+    Dim nodeProcesses() As System.Diagnostics.Process
     '   Symbolic window showing constants for webcast panels
     Private Const SW_SHOW As Integer = 5       'Activates the window and displays it in its current size and position
     Private Const SW_HIDE As Integer = 0       'Hides the window and activates another window
