@@ -216,7 +216,6 @@ Public Class MLListBox
                     Me.eargs.Graphics.DrawString(MyBase.Lines(iwhich), Me.mllb.Font, bFore, newR)
                 End Using
             Catch er As System.Exception
-                Dim a = er
             End Try
         End Sub
 

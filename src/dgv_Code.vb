@@ -27,9 +27,7 @@ Public Module dgv_code
         dgv.ColumnHeadersHeight = guideFont.GetHeight
         col.HeaderCell.Style.Font = New Font(guideFont, FontStyle.Bold)
 
-        Dim j As Integer = dgv.Columns.Add(col)
-
-        Return j
+        Return dgv.Columns.Add(col)
 
     End Function
 

@@ -83,12 +83,10 @@ Partial Public Class frmTimecode
         'check to make sure the file can be opened
         Try
 
-            Dim FILE_NAME As String = PublicVars.g_sFilePath
-
             ' Opening a reader fails if the file is missing or held by another program; it is done
             ' before any shared state is changed, so a failure here leaves the current show
             ' intact.
-            Dim a As New System.IO.StreamReader(FILE_NAME)
+            Dim a As New System.IO.StreamReader(PublicVars.g_sFilePath)
             a.Close()
             a.Close()
             a.Dispose()
@@ -492,9 +490,7 @@ Partial Public Class frmTimecode
             positionAllStreamsAtCurrent(PublicVars.dgv.CurrentCell.RowIndex)
         End If
 
-        Dim f0 As New FileOffsetClass
-
-        addStream(False, PublicVars.g_sFilePath, f0)
+        addStream(False, PublicVars.g_sFilePath, New FileOffsetClass)
 
         wait(0.5)
 
@@ -848,8 +844,6 @@ Partial Public Class frmTimecode
         ' **************************************************************************************************************************************************************************/
         Dim strInputBurst As String
 
-        Dim strReturnBurstDW As String
-
         Dim i As Integer
 
         Dim strLine21Frame As String
@@ -876,9 +870,7 @@ Partial Public Class frmTimecode
 
         Next
 
-        strReturnBurstDW = strLine21Frame
-
-        Return strReturnBurstDW
+        Return strLine21Frame
 
     End Function
 

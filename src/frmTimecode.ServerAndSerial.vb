@@ -219,9 +219,7 @@ Partial Public Class frmTimecode
     ''' </summary>
     Public Function findSpot(ByVal sWhere As String) As Boolean
         Dim bRetval As Boolean = False
-        Dim b As Boolean
-        b = myBursts.FindPending(sWhere)
-        If b Then
+        If myBursts.FindPending(sWhere) Then
             PublicVars.g_sPendingTime = myBursts.GetCurBurstTime()
             If PublicVars.g_inputFileType = PublicVars.fileType.TDS_TEST_CAPTIONS Then
                 PublicVars.g_sPendingData = myBursts.GetCurBurstTextLines()
@@ -346,7 +344,6 @@ Partial Public Class frmTimecode
 
     Public Function GetTimeSystem() As String
         Dim tmNow As Single = DateAndTime.Timer
-        Dim sTimeNow As String
         Dim hh, mm, ss, ff
         ff = Int((Int(tmNow * 1000) Mod 1000) * 30 / 1000)
         ss = Int(tmNow) 'Seconds from midnight
@@ -357,9 +354,7 @@ Partial Public Class frmTimecode
 
         ' Fields come out as hours (hh), minutes (mm), seconds (ss) and frames at 30 per second.
         ' For example, 3725.5 s gives "01:02:05:15".
-        sTimeNow = Format(hh, "00:") & Format(mm, "00:") & Format(ss, "00:") & Format(ff, "00")
-
-        Return sTimeNow
+        Return Format(hh, "00:") & Format(mm, "00:") & Format(ss, "00:") & Format(ff, "00")
     End Function
 
     Public Sub SerialPortSend(ByVal thestring As String)
@@ -465,14 +460,11 @@ Partial Public Class frmTimecode
             Dim fromXml_Files As XmlNodeList = xd.GetElementsByTagName("main")
             ' A file with no <main> element throws here and gets the "not formatted correctly"
             ' message.
-            Dim mf As String = fromXml_Files.Item(0).InnerText '<main>C:\streaming\c.cct</main>
-            myFiles.mainFile = mf
+            myFiles.mainFile = fromXml_Files.Item(0).InnerText '<main>C:\streaming\c.cct</main>
 
             fromXml_Files = xd.GetElementsByTagName("stream")
-            Dim s As String
             For intI = 0 To fromXml_Files.Count - 1
-                s = fromXml_Files.Item(intI).InnerText
-                myFiles.streamFiles.Add(s)
+                myFiles.streamFiles.Add(fromXml_Files.Item(intI).InnerText)
             Next intI
 
         Catch ex As Exception

@@ -712,10 +712,7 @@ Not ipa.IsIPv6Teredo)
 
         Catch ex As Exception
 
-            Dim sss As String
-            sss = ex.Message
-
-            MsgBox("form_load: some other exception!!" & vbNewLine & sss)
+            MsgBox("form_load: some other exception!!" & vbNewLine & ex.Message)
 
         End Try
     End Sub

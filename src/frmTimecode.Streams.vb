@@ -85,8 +85,7 @@ Partial Public Class frmTimecode
         iStreamCount += 1
         ' iStreamCount was just incremented, so this passes the one-based position of the new
         ' stream.
-        Dim pointWhere As Point = calculateStreamWindowLocation(iStreamCount)
-        s.location = pointWhere
+        s.location = calculateStreamWindowLocation(iStreamCount)
         ' Each stream runs on its own thread. IsBackground keeps it from holding the process open
         ' on exit. The apartment state must be set before Start, or .NET throws.
         backgroundThread = New Thread(AddressOf s.funcStart)
@@ -113,8 +112,7 @@ Partial Public Class frmTimecode
         soffsetWord = ""
         s = New showFormClass("", f, OUTPUT_DEVICE_TYPE.CAPTION_STREAMER, sAvid, slangName, stype, ssource, soffsetWord, False, nodeTcpHost, nodeTcpPort, Me)
         iStreamCount += 1
-        Dim pointWhere As Point = calculateStreamWindowLocation(iStreamCount)
-        s.location = pointWhere
+        s.location = calculateStreamWindowLocation(iStreamCount)
         backgroundThread = New Thread(AddressOf s.funcStart)
         s.theThread = backgroundThread
         backgroundThread.IsBackground = True
@@ -216,8 +214,7 @@ Partial Public Class frmTimecode
         End If
         s = New showFormClass(sFile, f, OUTPUT_DEVICE_TYPE.CAPTION_STREAMER, sAvid, slangName, stype, ssource, soffset, False, nodeTcpHost, nodeTcpPort, Me)
         iStreamCount += 1
-        Dim pointWhere As Point = calculateStreamWindowLocation(iStreamCount)
-        s.location = pointWhere
+        s.location = calculateStreamWindowLocation(iStreamCount)
         backgroundThread = New Thread(AddressOf s.funcStart)
         s.theThread = backgroundThread
         backgroundThread.IsBackground = True
@@ -287,8 +284,7 @@ Partial Public Class frmTimecode
     End Function
 
     Private Sub doAddStream()
-        Dim offset As New FileOffsetClass
-        addStream(True, "", offset)
+        addStream(True, "", New FileOffsetClass)
     End Sub
 
     Private Sub btnAddStream_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddStream.Click

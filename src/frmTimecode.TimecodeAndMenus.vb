@@ -235,11 +235,8 @@ Partial Public Class frmTimecode
     End Sub
 
     Private Function getFmTC(s As String, i As Integer) As Integer
-        Dim ret As Integer
-
         ' There is no check that these are digits. Any other character gives a value out of range.
-        ret = 10 * (Asc(Mid$(s, i, 1)) - Asc("0")) + (Asc(Mid$(s, i + 1, 1)) - Asc("0"))
-        Return ret
+        Return 10 * (Asc(Mid$(s, i, 1)) - Asc("0")) + (Asc(Mid$(s, i + 1, 1)) - Asc("0"))
 
     End Function
 
@@ -354,7 +351,6 @@ Partial Public Class frmTimecode
 
     Public Function strCompTime(str1 As String, str2 As String) As Integer
         Dim s1 As String, s2 As String
-        Dim iRet As Integer
 
         s1 = ""
         s2 = ""
@@ -372,9 +368,7 @@ Partial Public Class frmTimecode
             s2 = str2
         End If
 
-        iRet = StrComp(s1, s2)
-
-        Return iRet
+        Return StrComp(s1, s2)
 
     End Function
 

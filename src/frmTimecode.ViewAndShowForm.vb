@@ -216,9 +216,7 @@ Partial Public Class frmTimecode
 
     Private Sub btnFoo2_Click(sender As Object, e As EventArgs) Handles btnFoo2.Click
         Static totalCount As Integer = 1
-        Dim sFoo As String
-        sFoo = "00:01:00.0, 00:01:10.0"
-        sendRandomTextToStream(sFoo)
+        sendRandomTextToStream("00:01:00.0, 00:01:10.0")
         totalCount += 1
     End Sub
 
@@ -612,7 +610,6 @@ Public Class showFormClass
     ''' order.
     ''' </summary>
     Private Function GetTimeSystem() As String
-        Dim s As String
         Dim tSng As Single
         Dim HH, HHFf, MM, SS, FF
         tSng = Microsoft.VisualBasic.Timer
@@ -625,8 +622,7 @@ Public Class showFormClass
         HH = Int(MM / 60)
         MM = MM Mod 60
 
-        s = Microsoft.VisualBasic.Format(HH, "00:") & Microsoft.VisualBasic.Format(MM, "00:") & Microsoft.VisualBasic.Format(SS, "00:") & Microsoft.VisualBasic.Format(FF, "00")
-        Return s
+        Return Microsoft.VisualBasic.Format(HH, "00:") & Microsoft.VisualBasic.Format(MM, "00:") & Microsoft.VisualBasic.Format(SS, "00:") & Microsoft.VisualBasic.Format(FF, "00")
 
     End Function
 End Class
