@@ -210,7 +210,7 @@ Public Class MLListBox
         Public Sub highlightSomeLine(ByVal iwhich As Integer)
             If bInMonologue = False Then Return
             Try
-                Dim newR As Rectangle = New Rectangle(Me.eargs.ClipRectangle.Left, CInt(((iwhich + Me.eargs.ClipRectangle.Top) + (Me.Font.Height * iwhich) - (CDbl(iwhich) / 2))), Me.eargs.ClipRectangle.Width, Me.mllb.Font.Height)
+                Dim newR As Rectangle = New Rectangle(Me.eargs.ClipRectangle.Left, CInt(((iwhich + Me.eargs.ClipRectangle.Top) + (Me.Font.Height * iwhich) - (iwhich / 2))), Me.eargs.ClipRectangle.Width, Me.mllb.Font.Height)
                 Using bLine As New SolidBrush(Color.Red), bFore As New SolidBrush(mllb.highlightForeColor)
                     Me.eargs.Graphics.FillRectangle(bLine, newR)
                     Me.eargs.Graphics.DrawString(MyBase.Lines(iwhich), Me.mllb.Font, bFore, newR)

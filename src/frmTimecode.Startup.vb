@@ -553,7 +553,7 @@ Not ipa.IsIPv6Teredo)
 
             ' End stops the process at once, without FormClosing or gracefulExit.
             If Not File.Exists("C:\Program Files\nodejs\node.exe") Then
-                If MsgBox("NodeJS does not appear to be installed." & CStr(vbCr) & CStr(vbCr) & "Run CC Theater anyway?", MsgBoxStyle.YesNo, "Checking for NodeJS installation") = MsgBoxResult.No Then
+                If MsgBox("NodeJS does not appear to be installed." & vbCr & vbCr & "Run CC Theater anyway?", MsgBoxStyle.YesNo, "Checking for NodeJS installation") = MsgBoxResult.No Then
                     End
                 End If
             End If
@@ -569,7 +569,7 @@ Not ipa.IsIPv6Teredo)
             bDoDebug = False
 
             setPanelAdvancedVisibility(panelAdvanced.Visible)
-            qRWCout.delimiter = CStr(vbCr)
+            qRWCout.delimiter = vbCr
 
             Try
                 ' selects default timecode type, node timecode telnet

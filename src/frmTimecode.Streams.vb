@@ -42,9 +42,9 @@ Partial Public Class frmTimecode
                 Dim stuffs() As String = s.Trim.Split("#")
                 Dim namevalues() As String
                 For Each substuff As String In stuffs
-                    If substuff.ToString.Trim.Length >= 3 Then
+                    If substuff.Trim.Length >= 3 Then
                         namevalues = substuff.Trim.Split("=")
-                        Dim keyName As String = namevalues(0).ToString.Trim
+                        Dim keyName As String = namevalues(0).Trim
                         Dim value As String
                         If namevalues.Length > 1 Then
                             value = namevalues(1).Trim
