@@ -253,9 +253,9 @@ Partial Public Class frmTimecode
 
         'Before terminating, clear the point size grid or zero the horizontal scroll count and line 16 column 1 count or whatever
 
-        If PublicVars.i_ExitDisplayTask = 1 Then
+        If PublicVars.i_ExitDisplayTask = PublicVars.EXITDISPTASK_STB Then
             showStartupBarker(True)
-        ElseIf PublicVars.i_ExitDisplayTask = 2 Then
+        ElseIf PublicVars.i_ExitDisplayTask = PublicVars.EXITDISPTASK_CLS Then
             DWErase()
         End If
 

@@ -173,7 +173,7 @@ Partial Public Class frmTimecode
             ' characters at row i, column 1, while the on-screen caption gets the full row.
             For i As Integer = 1 To theStartupBarker.used
                 sCaption = sCaption & obfuscateIt(theStartupBarker.row(i)) & vbCrLf
-                DWText(Mid(obfuscateIt(theStartupBarker.row(i)), 1, 32), i, 1)
+                DWText(Mid(obfuscateIt(theStartupBarker.row(i)), 1, DEVICEWIDTH), i, 1)
             Next
             UIthisCaption(sCaption)
         End If

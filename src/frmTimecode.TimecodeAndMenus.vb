@@ -162,44 +162,44 @@ Partial Public Class frmTimecode
         ' Both timecodes must be "HH:MM:SS:FF" with digits at positions 1, 4, 7 and 10. The result
         ' wraps modulo 24 hours instead of going negative. At 30 fps, 00:00:01:05 minus
         ' 00:00:00:10 gives 00:00:00:25.
-        iTmp = getFmTC(s1, 10) - getFmTC(s2, 10)
+        iTmp = getFmTC(s1, FRM) - getFmTC(s2, FRM)
         iBorrow = 0
         If (iTmp < 0) Then
             iBorrow = iBorrow + 1
             iTmp = iTmp + g_nFileFPS
         End If
-        putToTC(d, 10, iTmp)
+        putToTC(d, FRM, iTmp)
 
-        iTmp = getFmTC(s1, 7) - getFmTC(s2, 7) - iBorrow
+        iTmp = getFmTC(s1, SEC) - getFmTC(s2, SEC) - iBorrow
         iBorrow = 0
         If (iTmp < 0) Then
             iBorrow = iBorrow + 1
             iTmp = iTmp + 60
 
         End If
-        putToTC(d, 7, iTmp)
+        putToTC(d, SEC, iTmp)
 
-        iTmp = getFmTC(s1, 4) - getFmTC(s2, 4) - iBorrow
+        iTmp = getFmTC(s1, MNS) - getFmTC(s2, MNS) - iBorrow
         iBorrow = 0
         If (iTmp < 0) Then
             iBorrow = iBorrow + 1
             iTmp = iTmp + 60
 
         End If
-        putToTC(d, 4, iTmp)
+        putToTC(d, MNS, iTmp)
 
-        iTmp = getFmTC(s1, 1) - getFmTC(s2, 1) - iBorrow
+        iTmp = getFmTC(s1, HRS) - getFmTC(s2, HRS) - iBorrow
         iBorrow = 0
         If (iTmp < 0) Then
             iTmp = iTmp + 24
         End If
-        putToTC(d, 1, iTmp)
+        putToTC(d, HRS, iTmp)
     End Sub
 
     Public Sub AddTC(ByRef s As String, s1 As String, s2 As String)
         Dim iTmp As Integer, iCarry As Integer
 
-        iTmp = getFmTC(s1, 10) + getFmTC(s2, 10)
+        iTmp = getFmTC(s1, FRM) + getFmTC(s2, FRM)
         iCarry = 0
         ' The frame carry uses g_nFileFPS, so it must be set before any timecode math. Hours past
         ' 23 wrap to 0.
@@ -207,30 +207,30 @@ Partial Public Class frmTimecode
             iCarry = iCarry + 1
             iTmp = iTmp - g_nFileFPS
         End If
-        putToTC(s, 10, iTmp)
+        putToTC(s, FRM, iTmp)
 
-        iTmp = getFmTC(s1, 7) + getFmTC(s2, 7) + iCarry
+        iTmp = getFmTC(s1, SEC) + getFmTC(s2, SEC) + iCarry
         iCarry = 0
         If (iTmp > 59) Then
             iCarry = iCarry + 1
             iTmp = iTmp - 60
         End If
-        putToTC(s, 7, iTmp)
+        putToTC(s, SEC, iTmp)
 
-        iTmp = getFmTC(s1, 4) + getFmTC(s2, 4) + iCarry
+        iTmp = getFmTC(s1, MNS) + getFmTC(s2, MNS) + iCarry
         iCarry = 0
         If (iTmp > 59) Then
             iCarry = iCarry + 1
             iTmp = iTmp - 60
         End If
-        putToTC(s, 4, iTmp)
+        putToTC(s, MNS, iTmp)
 
-        iTmp = getFmTC(s1, 1) + getFmTC(s2, 1) + iCarry
+        iTmp = getFmTC(s1, HRS) + getFmTC(s2, HRS) + iCarry
         iCarry = 0
         If (iTmp > 23) Then
             iTmp = iTmp - 24
         End If
-        putToTC(s, 1, iTmp)
+        putToTC(s, HRS, iTmp)
 
     End Sub
 
@@ -256,10 +256,10 @@ Partial Public Class frmTimecode
         Dim i As Long
 
         ' At 24 fps, 01:00:00:00 is 86400 frames.
-        i = getFmTC(s, 10)
-        i = i + getFmTC(s, 7) * g_nFileFPS
-        i = i + getFmTC(s, 4) * g_nFileFPS * 60
-        i = i + getFmTC(s, 1) * g_nFileFPS * 3600
+        i = getFmTC(s, FRM)
+        i = i + getFmTC(s, SEC) * g_nFileFPS
+        i = i + getFmTC(s, MNS) * g_nFileFPS * 60
+        i = i + getFmTC(s, HRS) * g_nFileFPS * 3600
 
         Return i
 
@@ -270,10 +270,10 @@ Partial Public Class frmTimecode
         Dim l As Long
 
         f = 0
-        l = getFmTC(s, 1) * 3600 + getFmTC(s, 4) * 60
-        f = getFmTC(s, 7)
+        l = getFmTC(s, HRS) * 3600 + getFmTC(s, MNS) * 60
+        f = getFmTC(s, SEC)
         ' At 24 fps, 00:01:30:12 is 90.5 seconds.
-        f = f + getFmTC(s, 10) / g_nFileFPS
+        f = f + getFmTC(s, FRM) / g_nFileFPS
 
         TCToSecs = l + f
 
@@ -305,7 +305,7 @@ Partial Public Class frmTimecode
 
         ' Once more than 15 consistent jumps have piled up, the new time is taken as good. This is
         ' how the flywheel follows a real relocation.
-        If g_nBadTimeConfidence > 15 Then
+        If g_nBadTimeConfidence > DEF_CONFIDENCE Then
             bOverride = True
 
         Else
