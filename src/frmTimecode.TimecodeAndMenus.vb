@@ -628,12 +628,12 @@ Partial Public Class frmTimecode
     End Sub
 
     Private Sub projectorLanguageOpen(sLangXml As String)
-        Dim sNN As String
+        Dim sPort As String
         Dim p As String
         Dim sProg As String
 
         ' Port 80 is left out of the URL.
-        sNN = IIf(nodeTextServerPort = 80, "", ":" & nodeTextServerPort.ToString)
+        sPort = IIf(nodeTextServerPort = 80, "", ":" & nodeTextServerPort.ToString)
 
         If theChannel.program.Trim = "" Then
             sProg = My.Settings.PropertyValues("ChannelProgram").Property.DefaultValue
@@ -641,7 +641,7 @@ Partial Public Class frmTimecode
             sProg = theChannel.program.trim
         End If
 
-        p = "http://localhost" & sNN & "/projector.html" & _
+        p = "http://localhost" & sPort & "/projector.html" & _
         "?channel=" & ProgNameHardwired & ",caption," & sLangXml
 
         openInBrowser(p)
