@@ -216,9 +216,7 @@ Partial Public Class frmTimecode
 
     Private Sub btnFoo2_Click(sender As Object, e As EventArgs) Handles btnFoo2.Click
         Static totalCount As Integer = 1
-        Dim sFoo As String
-        sFoo = "00:01:00.0, 00:01:10.0"
-        sendRandomTextToStream(sFoo)
+        sendRandomTextToStream("00:01:00.0, 00:01:10.0")
         totalCount += 1
     End Sub
 
@@ -265,7 +263,7 @@ Partial Public Class frmTimecode
 
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles btnSendCaption.Click
+    Private Sub btnSendCaption_Click(sender As Object, e As EventArgs) Handles btnSendCaption.Click
         doSendCurrentCaption()
     End Sub
 
@@ -306,26 +304,26 @@ Partial Public Class frmTimecode
     ''' tips are off, on header rows and past the last row. Outside cells the previous tip is left
     ''' as it is.
     ''' </summary>
-    Private Sub someDgv_MouseMove(sender As Object, e As MouseEventArgs) Handles someDgv.MouseMove
+    Private Sub dgvGuideTrack_MouseMove(sender As Object, e As MouseEventArgs) Handles dgvGuideTrack.MouseMove
         If (bShowTooltipGuideTrack = False) Then
-            g_frmMain.dgvToolTip.SetToolTip(Me.someDgv, "")
+            g_frmMain.dgvToolTip.SetToolTip(Me.dgvGuideTrack, "")
             Return
         End If
         Dim iRow As Integer
         Dim sTip As String = ""
-        Dim hitTestInfo As DataGridView.HitTestInfo = Me.someDgv.HitTest(e.X, e.Y)
+        Dim hitTestInfo As DataGridView.HitTestInfo = Me.dgvGuideTrack.HitTest(e.X, e.Y)
         If hitTestInfo.Type = DataGridViewHitTestType.Cell Then
             iRow = hitTestInfo.RowIndex
             If (iRow < 0) Then
-                g_frmMain.dgvToolTip.SetToolTip(Me.someDgv, "")
+                g_frmMain.dgvToolTip.SetToolTip(Me.dgvGuideTrack, "")
                 Return
             End If
-            If (iRow < Me.someDgv.Rows.Count) Then
+            If (iRow < Me.dgvGuideTrack.Rows.Count) Then
                 sTip = g_frmMain.myBursts.getComments(iRow + 1)
-                g_frmMain.dgvToolTip.SetToolTip(Me.someDgv, sTip)
+                g_frmMain.dgvToolTip.SetToolTip(Me.dgvGuideTrack, sTip)
 
             Else
-                g_frmMain.dgvToolTip.SetToolTip(Me.someDgv, "")
+                g_frmMain.dgvToolTip.SetToolTip(Me.dgvGuideTrack, "")
             End If
 
 
@@ -608,26 +606,23 @@ Public Class showFormClass
 
     ''' <summary>
     ''' Builds an hours:minutes:seconds:frames string from Microsoft.VisualBasic.Timer (seconds
-    ''' since midnight) at 30 frames per second. The names do not match their contents: HH ends up
-    ''' holding seconds, MM minutes and SS hours, so the Format call below emits SS, MM, HH, FF in
-    ''' that order.
+    ''' since midnight) at 30 frames per second. The Format call below emits HH, MM, SS, FF in that
+    ''' order.
     ''' </summary>
     Private Function GetTimeSystem() As String
-        Dim s As String
         Dim tSng As Single
         Dim HH, HHFf, MM, SS, FF
         tSng = Microsoft.VisualBasic.Timer
         ' The millisecond part is scaled to a whole frame count, 0..29. Example: Timer = 3723.5
         ' gives 500 ms, so FF = 15, and the result is "01:02:03:15".
         FF = Int((Int(tSng * 1000) Mod 1000) * 30 / 1000)
-        HH = Int(tSng)
-        MM = Int(HH / 60)
-        HH = HH Mod 60
-        SS = Int(MM / 60)
+        SS = Int(tSng)
+        MM = Int(SS / 60)
+        SS = SS Mod 60
+        HH = Int(MM / 60)
         MM = MM Mod 60
 
-        s = Microsoft.VisualBasic.Format(SS, "00:") & Microsoft.VisualBasic.Format(MM, "00:") & Microsoft.VisualBasic.Format(HH, "00:") & Microsoft.VisualBasic.Format(FF, "00")
-        Return s
+        Return Microsoft.VisualBasic.Format(HH, "00:") & Microsoft.VisualBasic.Format(MM, "00:") & Microsoft.VisualBasic.Format(SS, "00:") & Microsoft.VisualBasic.Format(FF, "00")
 
     End Function
 End Class

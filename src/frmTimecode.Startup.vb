@@ -14,7 +14,7 @@ Partial Public Class frmTimecode
 
     '-----------------------
 
-    Private Sub dgv_CellPainting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellPaintingEventArgs) Handles someDgv.CellPainting
+    Private Sub dgv_CellPainting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellPaintingEventArgs) Handles dgvGuideTrack.CellPainting
 
         Dim iCol As Integer = 0
         Dim iRow As Integer = 0
@@ -66,9 +66,9 @@ Partial Public Class frmTimecode
         ' draw cell contents
 
         If e.ColumnIndex = -1 Then
-            e.Graphics.DrawString(sText, someDgv.RowHeadersDefaultCellStyle.Font, myBrush, e.CellBounds.X, e.CellBounds.Y)
+            e.Graphics.DrawString(sText, dgvGuideTrack.RowHeadersDefaultCellStyle.Font, myBrush, e.CellBounds.X, e.CellBounds.Y)
         Else
-            e.Graphics.DrawString(sText, someDgv.DefaultCellStyle.Font, myBrush, e.CellBounds.X, e.CellBounds.Y)
+            e.Graphics.DrawString(sText, dgvGuideTrack.DefaultCellStyle.Font, myBrush, e.CellBounds.X, e.CellBounds.Y)
         End If
 
         ' draw cell borders
@@ -173,7 +173,7 @@ Partial Public Class frmTimecode
             ' characters at row i, column 1, while the on-screen caption gets the full row.
             For i As Integer = 1 To theStartupBarker.used
                 sCaption = sCaption & obfuscateIt(theStartupBarker.row(i)) & vbCrLf
-                DWText(Mid(obfuscateIt(theStartupBarker.row(i)), 1, 32), i, 1)
+                DWText(Mid(obfuscateIt(theStartupBarker.row(i)), 1, DEVICEWIDTH), i, 1)
             Next
             UIthisCaption(sCaption)
         End If
@@ -487,7 +487,7 @@ L0:
         '---------------------------------------
         ' INIT DGV
 
-        dgv = someDgv
+        dgv = dgvGuideTrack
         dgv.TabIndex = 1
         dgv.AllowUserToAddRows = False
         dgv.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.None
@@ -553,7 +553,7 @@ Not ipa.IsIPv6Teredo)
 
             ' End stops the process at once, without FormClosing or gracefulExit.
             If Not File.Exists("C:\Program Files\nodejs\node.exe") Then
-                If MsgBox("NodeJS does not appear to be installed." & CStr(vbCr) & CStr(vbCr) & "Run CC Theater anyway?", MsgBoxStyle.YesNo, "Checking for NodeJS installation") = MsgBoxResult.No Then
+                If MsgBox("NodeJS does not appear to be installed." & vbCr & vbCr & "Run CC Theater anyway?", MsgBoxStyle.YesNo, "Checking for NodeJS installation") = MsgBoxResult.No Then
                     End
                 End If
             End If
@@ -569,7 +569,7 @@ Not ipa.IsIPv6Teredo)
             bDoDebug = False
 
             setPanelAdvancedVisibility(panelAdvanced.Visible)
-            qRWCout.delimiter = CStr(vbCr)
+            qRWCout.delimiter = vbCr
 
             Try
                 ' selects default timecode type, node timecode telnet
@@ -712,10 +712,7 @@ Not ipa.IsIPv6Teredo)
 
         Catch ex As Exception
 
-            Dim sss As String
-            sss = ex.Message
-
-            MsgBox("form_load: some other exception!!" & vbNewLine & sss)
+            MsgBox("form_load: some other exception!!" & vbNewLine & ex.Message)
 
         End Try
     End Sub

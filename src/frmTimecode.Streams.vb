@@ -42,9 +42,9 @@ Partial Public Class frmTimecode
                 Dim stuffs() As String = s.Trim.Split("#")
                 Dim namevalues() As String
                 For Each substuff As String In stuffs
-                    If substuff.ToString.Trim.Length >= 3 Then
+                    If substuff.Trim.Length >= 3 Then
                         namevalues = substuff.Trim.Split("=")
-                        Dim keyName As String = namevalues(0).ToString.Trim
+                        Dim keyName As String = namevalues(0).Trim
                         Dim value As String
                         If namevalues.Length > 1 Then
                             value = namevalues(1).Trim
@@ -85,8 +85,7 @@ Partial Public Class frmTimecode
         iStreamCount += 1
         ' iStreamCount was just incremented, so this passes the one-based position of the new
         ' stream.
-        Dim pointWhere As Point = calculateStreamWindowLocation(iStreamCount)
-        s.location = pointWhere
+        s.location = calculateStreamWindowLocation(iStreamCount)
         ' Each stream runs on its own thread. IsBackground keeps it from holding the process open
         ' on exit. The apartment state must be set before Start, or .NET throws.
         backgroundThread = New Thread(AddressOf s.funcStart)
@@ -113,8 +112,7 @@ Partial Public Class frmTimecode
         soffsetWord = ""
         s = New showFormClass("", f, OUTPUT_DEVICE_TYPE.CAPTION_STREAMER, sAvid, slangName, stype, ssource, soffsetWord, False, nodeTcpHost, nodeTcpPort, Me)
         iStreamCount += 1
-        Dim pointWhere As Point = calculateStreamWindowLocation(iStreamCount)
-        s.location = pointWhere
+        s.location = calculateStreamWindowLocation(iStreamCount)
         backgroundThread = New Thread(AddressOf s.funcStart)
         s.theThread = backgroundThread
         backgroundThread.IsBackground = True
@@ -216,8 +214,7 @@ Partial Public Class frmTimecode
         End If
         s = New showFormClass(sFile, f, OUTPUT_DEVICE_TYPE.CAPTION_STREAMER, sAvid, slangName, stype, ssource, soffset, False, nodeTcpHost, nodeTcpPort, Me)
         iStreamCount += 1
-        Dim pointWhere As Point = calculateStreamWindowLocation(iStreamCount)
-        s.location = pointWhere
+        s.location = calculateStreamWindowLocation(iStreamCount)
         backgroundThread = New Thread(AddressOf s.funcStart)
         s.theThread = backgroundThread
         backgroundThread.IsBackground = True
@@ -287,8 +284,7 @@ Partial Public Class frmTimecode
     End Function
 
     Private Sub doAddStream()
-        Dim offset As New FileOffsetClass
-        addStream(True, "", offset)
+        addStream(True, "", New FileOffsetClass)
     End Sub
 
     Private Sub btnAddStream_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddStream.Click
@@ -338,7 +334,7 @@ Partial Public Class frmTimecode
     Private Sub ArrangeWindowsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ArrangeWindowsToolStripMenuItem.Click
         Me.Invoke(arngWindows)
         Me.Activate()
-        someDgv.Focus()
+        dgvGuideTrack.Focus()
     End Sub
 
     Private Sub disconnectStreams()
@@ -443,7 +439,7 @@ Partial Public Class frmTimecode
             zoomUIsetup(bZoomMode)
         End If
         Me.Activate()
-        someDgv.Focus()
+        dgvGuideTrack.Focus()
 
     End Sub
 
@@ -635,7 +631,7 @@ update_dgv:
                     Exit Sub
                 End If
                 preshowIndexStart = 1
-                preshowIndexEnd = someDgv.Rows.Count
+                preshowIndexEnd = dgvGuideTrack.Rows.Count
             End If
             lblPreshowLoop.Visible = True
             dgv_code.dgvSetSelection(preshowIndexStart - 1)
@@ -647,7 +643,7 @@ update_dgv:
             DemoModeToolStripMenuItem.Checked = False
             ' On stop, the selection moves to the row after the preshow, burst preshowIndexEnd +
             ' 1, but only if such a row exists. Monologue state is set to match that burst.
-            If preshowIndexEnd < someDgv.Rows.Count Then
+            If preshowIndexEnd < dgvGuideTrack.Rows.Count Then
                 If myBursts.getIthBurst(preshowIndexEnd + 1).captionStyle = CCSTYLETYPE.MONOLOGUE Then
                     bInMonologue = True
                 Else
@@ -690,7 +686,7 @@ update_dgv:
         r.Close()
 
         frmEditor.addNumbers()
-        Dim mb As Burst = myBursts.Item(someDgv.SelectedRows(0).Index + 1)
+        Dim mb As Burst = myBursts.Item(dgvGuideTrack.SelectedRows(0).Index + 1)
         If mb.clines.Count > 0 Then
             tosearch = mb.clines(1)
             Dim i As Integer = InStr(frmEditor.rtbFile.Text, tosearch)

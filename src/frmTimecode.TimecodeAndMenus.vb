@@ -20,7 +20,7 @@ Partial Public Class frmTimecode
         '* This is NOT called for loading CEA-608
         '***
         Dim iLen As Integer, i As Integer
-        Dim iCtrlCount As Integer, iFoo As Integer
+        Dim iCtrlCount As Integer, iCtrlTime As Integer
         Dim iStart As Integer, iEnd As Integer
 
         ' Only TDS_LINE_21 input gets compensated. The two other tests do not change the result.
@@ -36,17 +36,17 @@ Partial Public Class frmTimecode
             Next
 
             ' Each control character is counted as two characters of display time. They are taken
-            ' out of iLen and added back through iFoo, which doubles again under auto pair
+            ' out of iLen and added back through iCtrlTime, which doubles again under auto pair
             ' doubling.
-            iFoo = iCtrlCount * 2
-            iLen = iLen - iFoo
+            iCtrlTime = iCtrlCount * 2
+            iLen = iLen - iCtrlTime
             If g_bAutoPairDoubling Then
-                iFoo = iFoo * 2
+                iCtrlTime = iCtrlTime * 2
             End If
 
             ' iLen is now  character count (without spaces) of how long it should take to 
             ' read PLUS control characters..  We'll figure two chars per frame
-            iStart = CInt((iLen + iFoo) / 2)
+            iStart = CInt((iLen + iCtrlTime) / 2)
 
             ' The lead time is the frame count at two characters per frame, minus five frames.
             ' Short captions of five frames or less are left alone.
@@ -54,16 +54,16 @@ Partial Public Class frmTimecode
                 'subtraction code
                 Dim sLower As String
                 Dim sUpper As String
-                Dim ss As Integer, mm As Integer
+                Dim ff As Integer, ss As Integer
                 Dim iFinal As Integer
                 Dim sPrevious As String, s As String
 
                 iFinal = iStart - 5
                 ' This split assumes 30 frames per second whatever g_nFileFPS is. For example,
                 ' iFinal 45 gives "00:00:01:15". The frames are written in the last field.
-                mm = iFinal \ 30
-                ss = iFinal - (mm * 30)
-                sLower = "00:00:" & Format(mm, "00") & ":" & Format(ss, "00")
+                ss = iFinal \ 30
+                ff = iFinal - (ss * 30)
+                sLower = "00:00:" & Format(ss, "00") & ":" & Format(ff, "00")
 
                 'now, addition code
                 sPrevious = g_sPendingTime
@@ -162,44 +162,44 @@ Partial Public Class frmTimecode
         ' Both timecodes must be "HH:MM:SS:FF" with digits at positions 1, 4, 7 and 10. The result
         ' wraps modulo 24 hours instead of going negative. At 30 fps, 00:00:01:05 minus
         ' 00:00:00:10 gives 00:00:00:25.
-        iTmp = getFmTC(s1, 10) - getFmTC(s2, 10)
+        iTmp = getFmTC(s1, FRM) - getFmTC(s2, FRM)
         iBorrow = 0
         If (iTmp < 0) Then
             iBorrow = iBorrow + 1
             iTmp = iTmp + g_nFileFPS
         End If
-        putToTC(d, 10, iTmp)
+        putToTC(d, FRM, iTmp)
 
-        iTmp = getFmTC(s1, 7) - getFmTC(s2, 7) - iBorrow
+        iTmp = getFmTC(s1, SEC) - getFmTC(s2, SEC) - iBorrow
         iBorrow = 0
         If (iTmp < 0) Then
             iBorrow = iBorrow + 1
             iTmp = iTmp + 60
 
         End If
-        putToTC(d, 7, iTmp)
+        putToTC(d, SEC, iTmp)
 
-        iTmp = getFmTC(s1, 4) - getFmTC(s2, 4) - iBorrow
+        iTmp = getFmTC(s1, MNS) - getFmTC(s2, MNS) - iBorrow
         iBorrow = 0
         If (iTmp < 0) Then
             iBorrow = iBorrow + 1
             iTmp = iTmp + 60
 
         End If
-        putToTC(d, 4, iTmp)
+        putToTC(d, MNS, iTmp)
 
-        iTmp = getFmTC(s1, 1) - getFmTC(s2, 1) - iBorrow
+        iTmp = getFmTC(s1, HRS) - getFmTC(s2, HRS) - iBorrow
         iBorrow = 0
         If (iTmp < 0) Then
             iTmp = iTmp + 24
         End If
-        putToTC(d, 1, iTmp)
+        putToTC(d, HRS, iTmp)
     End Sub
 
     Public Sub AddTC(ByRef s As String, s1 As String, s2 As String)
         Dim iTmp As Integer, iCarry As Integer
 
-        iTmp = getFmTC(s1, 10) + getFmTC(s2, 10)
+        iTmp = getFmTC(s1, FRM) + getFmTC(s2, FRM)
         iCarry = 0
         ' The frame carry uses g_nFileFPS, so it must be set before any timecode math. Hours past
         ' 23 wrap to 0.
@@ -207,39 +207,36 @@ Partial Public Class frmTimecode
             iCarry = iCarry + 1
             iTmp = iTmp - g_nFileFPS
         End If
-        putToTC(s, 10, iTmp)
+        putToTC(s, FRM, iTmp)
 
-        iTmp = getFmTC(s1, 7) + getFmTC(s2, 7) + iCarry
+        iTmp = getFmTC(s1, SEC) + getFmTC(s2, SEC) + iCarry
         iCarry = 0
         If (iTmp > 59) Then
             iCarry = iCarry + 1
             iTmp = iTmp - 60
         End If
-        putToTC(s, 7, iTmp)
+        putToTC(s, SEC, iTmp)
 
-        iTmp = getFmTC(s1, 4) + getFmTC(s2, 4) + iCarry
+        iTmp = getFmTC(s1, MNS) + getFmTC(s2, MNS) + iCarry
         iCarry = 0
         If (iTmp > 59) Then
             iCarry = iCarry + 1
             iTmp = iTmp - 60
         End If
-        putToTC(s, 4, iTmp)
+        putToTC(s, MNS, iTmp)
 
-        iTmp = getFmTC(s1, 1) + getFmTC(s2, 1) + iCarry
+        iTmp = getFmTC(s1, HRS) + getFmTC(s2, HRS) + iCarry
         iCarry = 0
         If (iTmp > 23) Then
             iTmp = iTmp - 24
         End If
-        putToTC(s, 1, iTmp)
+        putToTC(s, HRS, iTmp)
 
     End Sub
 
     Private Function getFmTC(s As String, i As Integer) As Integer
-        Dim ret As Integer
-
         ' There is no check that these are digits. Any other character gives a value out of range.
-        ret = 10 * (Asc(Mid$(s, i, 1)) - Asc("0")) + (Asc(Mid$(s, i + 1, 1)) - Asc("0"))
-        Return ret
+        Return 10 * (Asc(Mid$(s, i, 1)) - Asc("0")) + (Asc(Mid$(s, i + 1, 1)) - Asc("0"))
 
     End Function
 
@@ -259,10 +256,10 @@ Partial Public Class frmTimecode
         Dim i As Long
 
         ' At 24 fps, 01:00:00:00 is 86400 frames.
-        i = getFmTC(s, 10)
-        i = i + getFmTC(s, 7) * g_nFileFPS
-        i = i + getFmTC(s, 4) * g_nFileFPS * 60
-        i = i + getFmTC(s, 1) * g_nFileFPS * 3600
+        i = getFmTC(s, FRM)
+        i = i + getFmTC(s, SEC) * g_nFileFPS
+        i = i + getFmTC(s, MNS) * g_nFileFPS * 60
+        i = i + getFmTC(s, HRS) * g_nFileFPS * 3600
 
         Return i
 
@@ -273,10 +270,10 @@ Partial Public Class frmTimecode
         Dim l As Long
 
         f = 0
-        l = getFmTC(s, 1) * 3600 + getFmTC(s, 4) * 60
-        f = getFmTC(s, 7)
+        l = getFmTC(s, HRS) * 3600 + getFmTC(s, MNS) * 60
+        f = getFmTC(s, SEC)
         ' At 24 fps, 00:01:30:12 is 90.5 seconds.
-        f = f + getFmTC(s, 10) / g_nFileFPS
+        f = f + getFmTC(s, FRM) / g_nFileFPS
 
         TCToSecs = l + f
 
@@ -308,7 +305,7 @@ Partial Public Class frmTimecode
 
         ' Once more than 15 consistent jumps have piled up, the new time is taken as good. This is
         ' how the flywheel follows a real relocation.
-        If g_nBadTimeConfidence > 15 Then
+        If g_nBadTimeConfidence > DEF_CONFIDENCE Then
             bOverride = True
 
         Else
@@ -354,7 +351,6 @@ Partial Public Class frmTimecode
 
     Public Function strCompTime(str1 As String, str2 As String) As Integer
         Dim s1 As String, s2 As String
-        Dim iRet As Integer
 
         s1 = ""
         s2 = ""
@@ -372,13 +368,11 @@ Partial Public Class frmTimecode
             s2 = str2
         End If
 
-        iRet = StrComp(s1, s2)
-
-        Return iRet
+        Return StrComp(s1, s2)
 
     End Function
 
-    Private Sub showStartupBarker(bfoo1 As Boolean)
+    Private Sub showStartupBarker(bDoIt As Boolean)
         DataWall.showStartupBarker(True)
     End Sub
 
@@ -634,12 +628,12 @@ Partial Public Class frmTimecode
     End Sub
 
     Private Sub projectorLanguageOpen(sLangXml As String)
-        Dim sNN As String
+        Dim sPort As String
         Dim p As String
         Dim sProg As String
 
         ' Port 80 is left out of the URL.
-        sNN = IIf(nodeTextServerPort = 80, "", ":" & nodeTextServerPort.ToString)
+        sPort = IIf(nodeTextServerPort = 80, "", ":" & nodeTextServerPort.ToString)
 
         If theChannel.program.Trim = "" Then
             sProg = My.Settings.PropertyValues("ChannelProgram").Property.DefaultValue
@@ -647,7 +641,7 @@ Partial Public Class frmTimecode
             sProg = theChannel.program.trim
         End If
 
-        p = "http://localhost" & sNN & "/projector.html" & _
+        p = "http://localhost" & sPort & "/projector.html" & _
         "?channel=" & ProgNameHardwired & ",caption," & sLangXml
 
         openInBrowser(p)
@@ -722,7 +716,7 @@ Partial Public Class frmTimecode
         End Try
     End Function
 
-    Private Sub mlb_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles someDgv.DragDrop
+    Private Sub dgv_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles dgvGuideTrack.DragDrop
         If e.Data.GetDataPresent(DataFormats.FileDrop) Then
             Dim filePaths As String() = CType(e.Data.GetData(DataFormats.FileDrop), String())
             ' how do we know whether it was a file or a folder?
@@ -738,7 +732,7 @@ Partial Public Class frmTimecode
 
     End Sub
 
-    Private Sub mlb_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles someDgv.DragEnter
+    Private Sub dgv_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles dgvGuideTrack.DragEnter
         If e.Data.GetDataPresent(DataFormats.FileDrop) Then
             e.Effect = DragDropEffects.All
         End If
@@ -764,7 +758,7 @@ Partial Public Class frmTimecode
 
             Invoke(arngWindows)
             Activate()
-            someDgv.Focus()
+            dgvGuideTrack.Focus()
 
         End If
 

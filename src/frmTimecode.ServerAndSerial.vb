@@ -107,13 +107,13 @@ Partial Public Class frmTimecode
     Private Function CheckIfNodeRunning() As Integer 'Count of Running Processes
         ' The count covers every process named node on the machine, not only ones this program
         ' started.
-        p = Process.GetProcessesByName("node")
-        Return p.Count
+        nodeProcesses = Process.GetProcessesByName("node")
+        Return nodeProcesses.Count
     End Function
 
     Public Sub KillRunningNodes()
-        p = Process.GetProcessesByName("node")
-        For Each proc As Process In p
+        nodeProcesses = Process.GetProcessesByName("node")
+        For Each proc As Process In nodeProcesses
             proc.Kill()
         Next
     End Sub
@@ -219,9 +219,7 @@ Partial Public Class frmTimecode
     ''' </summary>
     Public Function findSpot(ByVal sWhere As String) As Boolean
         Dim bRetval As Boolean = False
-        Dim b As Boolean
-        b = myBursts.FindPending(sWhere)
-        If b Then
+        If myBursts.FindPending(sWhere) Then
             PublicVars.g_sPendingTime = myBursts.GetCurBurstTime()
             If PublicVars.g_inputFileType = PublicVars.fileType.TDS_TEST_CAPTIONS Then
                 PublicVars.g_sPendingData = myBursts.GetCurBurstTextLines()
@@ -255,9 +253,9 @@ Partial Public Class frmTimecode
 
         'Before terminating, clear the point size grid or zero the horizontal scroll count and line 16 column 1 count or whatever
 
-        If PublicVars.i_ExitDisplayTask = 1 Then
+        If PublicVars.i_ExitDisplayTask = PublicVars.EXITDISPTASK_STB Then
             showStartupBarker(True)
-        ElseIf PublicVars.i_ExitDisplayTask = 2 Then
+        ElseIf PublicVars.i_ExitDisplayTask = PublicVars.EXITDISPTASK_CLS Then
             DWErase()
         End If
 
@@ -346,20 +344,17 @@ Partial Public Class frmTimecode
 
     Public Function GetTimeSystem() As String
         Dim tmNow As Single = DateAndTime.Timer
-        Dim sTimeNow As String
         Dim hh, mm, ss, ff
         ff = Int((Int(tmNow * 1000) Mod 1000) * 30 / 1000)
-        hh = Int(tmNow) 'Seconds from midnight
-        mm = Int(hh / 60) 'Minutes from midnight
-        ss = Int(mm / 60) 'Hours from midnight
-        hh = hh Mod 60 'Seconds of this minute
+        ss = Int(tmNow) 'Seconds from midnight
+        mm = Int(ss / 60) 'Minutes from midnight
+        hh = Int(mm / 60) 'Hours from midnight
+        ss = ss Mod 60 'Seconds of this minute
         mm = mm Mod 60 'minutes of this hour
 
-        ' Fields come out as hours (ss), minutes (mm), seconds (hh) and frames at 30 per second.
+        ' Fields come out as hours (hh), minutes (mm), seconds (ss) and frames at 30 per second.
         ' For example, 3725.5 s gives "01:02:05:15".
-        sTimeNow = Format(ss, "00:") & Format(mm, "00:") & Format(hh, "00:") & Format(ff, "00")
-
-        Return sTimeNow
+        Return Format(hh, "00:") & Format(mm, "00:") & Format(ss, "00:") & Format(ff, "00")
     End Function
 
     Public Sub SerialPortSend(ByVal thestring As String)
@@ -465,14 +460,11 @@ Partial Public Class frmTimecode
             Dim fromXml_Files As XmlNodeList = xd.GetElementsByTagName("main")
             ' A file with no <main> element throws here and gets the "not formatted correctly"
             ' message.
-            Dim mf As String = fromXml_Files.Item(0).InnerText '<main>C:\streaming\c.cct</main>
-            myFiles.mainFile = mf
+            myFiles.mainFile = fromXml_Files.Item(0).InnerText '<main>C:\streaming\c.cct</main>
 
             fromXml_Files = xd.GetElementsByTagName("stream")
-            Dim s As String
             For intI = 0 To fromXml_Files.Count - 1
-                s = fromXml_Files.Item(intI).InnerText
-                myFiles.streamFiles.Add(s)
+                myFiles.streamFiles.Add(fromXml_Files.Item(intI).InnerText)
             Next intI
 
         Catch ex As Exception

@@ -14,7 +14,7 @@ Partial Public Class frmTimecode
 
         Dim szFilePathOnly As String
 
-        Dim strPrevIt As String = ""
+        Dim strPrevCaptionStyle As String = ""
         Dim strPrevColor As String = ""
         Dim strPrevBgColor As String = ""
         Dim strPrevSize As String = ""
@@ -83,12 +83,10 @@ Partial Public Class frmTimecode
         'check to make sure the file can be opened
         Try
 
-            Dim FILE_NAME As String = PublicVars.g_sFilePath
-
             ' Opening a reader fails if the file is missing or held by another program; it is done
             ' before any shared state is changed, so a failure here leaves the current show
             ' intact.
-            Dim a As New System.IO.StreamReader(FILE_NAME)
+            Dim a As New System.IO.StreamReader(PublicVars.g_sFilePath)
             a.Close()
             a.Close()
             a.Dispose()
@@ -402,9 +400,9 @@ Partial Public Class frmTimecode
 
                 newitem = newitem & IIf(aBurst.isContinuation, "--continue", "")
 
-                newitem = newitem & IIf(strCaptionStyle <> strPrevIt, " ***** " & PublicVars.itoeCaptionStyle(aBurst.captionStyle).ToUpper, "")
+                newitem = newitem & IIf(strCaptionStyle <> strPrevCaptionStyle, " ***** " & PublicVars.itoeCaptionStyle(aBurst.captionStyle).ToUpper, "")
 
-                strPrevIt = strCaptionStyle
+                strPrevCaptionStyle = strCaptionStyle
 
                 newitem = newitem & IIf(aBurst.preformat, " *** PREFORMAT", "")
 
@@ -492,9 +490,7 @@ Partial Public Class frmTimecode
             positionAllStreamsAtCurrent(PublicVars.dgv.CurrentCell.RowIndex)
         End If
 
-        Dim f0 As New FileOffsetClass
-
-        addStream(False, PublicVars.g_sFilePath, f0)
+        addStream(False, PublicVars.g_sFilePath, New FileOffsetClass)
 
         wait(0.5)
 
@@ -848,8 +844,6 @@ Partial Public Class frmTimecode
         ' **************************************************************************************************************************************************************************/
         Dim strInputBurst As String
 
-        Dim strReturnBurstDW As String
-
         Dim i As Integer
 
         Dim strLine21Frame As String
@@ -862,23 +856,21 @@ Partial Public Class frmTimecode
 
         strLine21Frame = ""
 
-        Dim reflectTC As String = ""
+        Dim strDecoded As String = ""
 
         'decode all the line21 characters it contains
         For i = 1 To Len(strInputBurst)
 
             ' this function appends the output of the translation to the end of a dataMemory object
-            Line21ToDataWall.L21Decode(Mid$(strInputBurst, i, 1), reflectTC)
+            Line21ToDataWall.L21Decode(Mid$(strInputBurst, i, 1), strDecoded)
 
-            ' reflectTC is overwritten by each decode call, so it is appended once per input
+            ' strDecoded is overwritten by each decode call, so it is appended once per input
             ' character.
-            strLine21Frame = strLine21Frame & reflectTC
+            strLine21Frame = strLine21Frame & strDecoded
 
         Next
 
-        strReturnBurstDW = strLine21Frame
-
-        Return strReturnBurstDW
+        Return strLine21Frame
 
     End Function
 
