@@ -461,6 +461,9 @@ L0:
 
             Case Keys.Space
                 If bSpaceKeyTrap Then
+                    ' The guide track takes the focus, so the Space's key-up does not also click a
+                    ' focused button (Mono's buttons click on key-up).
+                    dgvGuideTrack.Focus()
                     ' Ctrl+Space steps back two rows before sending, so the caption sent is the
                     ' one two rows up.
                     If (keyData And Keys.Control) = Keys.Control Then

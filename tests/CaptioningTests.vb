@@ -29,6 +29,10 @@ Public Class CaptioningTests
 
     <Fact>
     Public Sub SpaceButtonMenuAndMouseModeSendAndMoveOnCtrlSpaceStepsBack()
+        ' Shown, so that the focus moves as in use (its Load, the start-up that mainForm stands
+        ' for, is left out).
+        RemoveHandler frm.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), frm, "frmTimecode_Load"), EventHandler)
+        frm.Show()
         Assert.True(openAnswered(writeTemp("send.txt", SCRIPT)))
         Assert.True(pressKey(frm, Keys.Space))
         Assert.Equal("Hi you", frm.rtbCurrentText.Text)
@@ -52,6 +56,13 @@ Public Class CaptioningTests
         Assert.Equal(3, row())
         Assert.True(pressKey(frm, Keys.M Or Keys.Control))
         Assert.False(overlay.Visible)
+        ' After a click the button has the focus, and Mono's button clicks on a Space's key-up:
+        ' the key-up must reach the control that the Space leaves focused, not the button.
+        frm.btnSendCaption.Focus()
+        Assert.True(pressKey(frm, Keys.Space))
+        callPrivate(allControls(frm).First(Function(c) c.Focused), "OnKeyUp", New KeyEventArgs(Keys.Space))
+        frm.Hide()
+        Assert.Equal("Mo one", frm.rtbCurrentText.Text)
     End Sub
 
     <Fact>
