@@ -29,10 +29,8 @@ Public Class CaptioningTests
 
     <Fact>
     Public Sub SpaceButtonMenuAndMouseModeSendAndMoveOnCtrlSpaceStepsBack()
-        ' Shown, so that the focus moves as in use (its Load, the start-up that mainForm stands
-        ' for, is left out).
-        RemoveHandler frm.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), frm, "frmTimecode_Load"), EventHandler)
-        frm.Show()
+        ' Shown, so that the focus moves as in use.
+        showMainForm()
         Assert.True(openAnswered(writeTemp("send.txt", SCRIPT)))
         Assert.True(pressKey(frm, Keys.Space))
         Assert.Equal("Hi you", frm.rtbCurrentText.Text)

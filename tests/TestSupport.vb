@@ -22,6 +22,13 @@ Module TestSupport
         Return theForm
     End Function
 
+    ''' <summary>Shows the main window, its Load (the start-up that mainForm stands for) left out.</summary>
+    Public Sub showMainForm()
+        Dim frm As frmTimecode = mainForm()
+        RemoveHandler frm.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), frm, "frmTimecode_Load"), EventHandler)
+        frm.Show()
+    End Sub
+
     ''' <summary>Writes text to a new file in the temp folder and returns its path.</summary>
     Public Function writeTemp(ByVal sName As String, ByVal sText As String) As String
         Dim sDir As String = Path.Combine(Path.GetTempPath(), "cctests-" & Process.GetCurrentProcess().Id)

@@ -106,11 +106,9 @@ Public Class TextServerTests
         Dim frm As frmTimecode = mainForm()
         ' The menu opens each page in the browser (BROWSER, which xdg-open starts), with the
         ' main window shown: the projector page then brings "CC Theater" back to the front.
-        ' (Its Load, the start-up that mainForm stands for, is left out.) It is shown before the
-        ' stream window's thread runs: Mono's X11 driver can hang showing a window while another
-        ' thread takes its events.
-        RemoveHandler frm.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), frm, "frmTimecode_Load"), EventHandler)
-        frm.Show()
+        ' It is shown before the stream window's thread runs: Mono's X11 driver can hang showing a
+        ' window while another thread takes its events.
+        showMainForm()
         Try
             showPages(frm)
         Finally
